@@ -15,12 +15,6 @@ Imports melnetor.GEPlot
 Public Class frmMenu
 
     Protected lic As QLM.LV
-    ''' <summary>
-    ''' bDataAlreadyRead is True when the current input has been read. Loading a configuration and
-    ''' starting a creation both reset it.
-    ''' </summary>
-    Dim bDataAlreadyRead As Boolean
-
     Private Sub frmMenu_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
         Try
             ' Set window caption
