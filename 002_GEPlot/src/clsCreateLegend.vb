@@ -295,7 +295,7 @@ Friend Class clsCreateLegend
             Next
 
             'saves the image
-            bmpLeg.Save(m_sFileBMP, ImageFormat.Bmp)
+            bmpLeg.Save(m_sFileBMP.Replace("\"c, IO.Path.DirectorySeparatorChar), ImageFormat.Bmp)
             bmpLeg = Nothing
 
         Catch ex As Exception

@@ -874,8 +874,9 @@ Module modGEPlot
             pB.Value = p
             ' Percentile p takes the sorted value at 1-based rank p·n/100, rounded half to even on
             ' assignment to Integer. Example with n = 250: p = 1 gives 2.5 → 2, the second
-            ' smallest; p = 50 gives 125; p = 100 gives 250, the maximum.
-            i = p * iBuffer / 100
+            ' smallest; p = 50 gives 125; p = 100 gives 250, the maximum. A rank that rounds to 0,
+            ' as with fewer than 51 values, takes the smallest value.
+            i = Math.Max(1, CInt(p * iBuffer / 100))
             Properties.Value.Percentiles(p - 1) = dValues(i - 1)
         Next
 
@@ -1244,6 +1245,7 @@ Module modGEPlot
             oKMLGrid.bFillPolygons = Options.Fill
             oKMLGrid.bOutlinePolygons = Options.Outline
             oKMLGrid.bTessellate = Options.Tessellate
+            oKMLGrid.bGreaterEqual = Options.GreaterEqual
 
 
             ' Variables returned to lookat
