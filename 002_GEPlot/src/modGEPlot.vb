@@ -398,7 +398,7 @@ Module modGEPlot
             ' Starts from record 2
             ' Loop unitl the record number
             For i = 2 To iBuffer 'Num_Row
-                pB.Value = i / (iBuffer - 1) * 100
+                pB.Value = (i - 1) / (iBuffer - 1) * 100
                 'Reading Cell Values from Excel and store them in variables
                 sX = Trim(oSheet.Cells(i, Files.ColumnX).Value)
                 If IsNumeric(sX) Then

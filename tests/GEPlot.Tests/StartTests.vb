@@ -4,7 +4,7 @@ Public Class StartTests
 
     <Fact>
     Public Sub Start_RefusedLicence_OpensRegistrationAndLeavesExitSet()
-        Ui.Run(Sub()
+        Ui.RunAlone(Sub()
                    Dim sDialog As String = Nothing
                    Ui.OnDialog = Sub(f As Form)
                                      sDialog = f.Name

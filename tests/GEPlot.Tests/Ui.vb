@@ -12,6 +12,9 @@ Friend Module Ui
     Private ReadOnly oQueue As New BlockingCollection(Of Action)
     Private oThread As Thread
     Private ReadOnly oAnswered As New HashSet(Of Form)
+    Private oDialogError As Exception
+    ' Set by Mono once a form has been loaded and shown
+    Private ReadOnly oShown As FieldInfo = GetType(Form).GetField("shown_raised", BindingFlags.NonPublic Or BindingFlags.Instance)
 
     ''' <summary>Texts of the message boxes shown since the last Reset.</summary>
     Public ReadOnly Messages As New List(Of String)
@@ -24,59 +27,121 @@ Friend Module Ui
         Messages.Clear()
         Answer = Nothing
         OnDialog = Nothing
+        oAnswered.Clear()
+        oDialogError = Nothing
     End Sub
 
     ''' <summary>Runs the action on the test thread and waits for it.</summary>
     Public Sub Run(ByVal action As Action)
         SyncLock oQueue
-            If oThread Is Nothing Then
-                oThread = New Thread(AddressOf Loop_)
-                oThread.SetApartmentState(ApartmentState.STA)
-                oThread.IsBackground = True
-                oThread.Start()
-            End If
+            If oThread Is Nothing Then oThread = StartThread(AddressOf Loop_)
         End SyncLock
         Dim oError As Exception = Nothing
         Dim oDone As New ManualResetEventSlim
         oQueue.Add(Sub()
-                       Try
-                           action()
-                       Catch ex As Exception
-                           oError = ex
-                       Finally
-                           oDone.Set()
-                       End Try
+                       oError = Execute(action)
+                       oDone.Set()
                    End Sub)
         If Not oDone.Wait(TimeSpan.FromMinutes(3)) Then Throw New TimeoutException("The test thread did not finish.")
         If oError IsNot Nothing Then Throw New Exception(oError.Message, oError)
     End Sub
 
-    Private Sub Loop_()
+    ''' <summary>
+    ''' Runs the action on a thread of its own, with its own form instances and message queue, for
+    ''' code that ends the message loops of its thread (Application.Exit).
+    ''' </summary>
+    Public Sub RunAlone(ByVal action As Action)
+        Dim oError As Exception = Nothing
+        Dim oAlone As Thread = StartThread(Sub()
+                                               Using oTimer As System.Windows.Forms.Timer = NewTimer()
+                                                   oError = Execute(action)
+                                                   ' Mono keeps the quit that Application.Exit posts for the next
+                                                   ' message loop of any thread: this dialog takes it
+                                                   Using oLast As New Form
+                                                       oLast.ShowDialog()
+                                                   End Using
+                                               End Using
+                                           End Sub)
+        If Not oAlone.Join(TimeSpan.FromMinutes(3)) Then Throw New TimeoutException("The test thread did not finish.")
+        If oError IsNot Nothing Then Throw New Exception(oError.Message, oError)
+    End Sub
+
+    Private Function StartThread(ByVal oStart As ThreadStart) As Thread
+        Dim oNew As New Thread(oStart)
+        oNew.SetApartmentState(ApartmentState.STA)
+        oNew.IsBackground = True
+        oNew.Start()
+        Return oNew
+    End Function
+
+    Private Function NewTimer() As System.Windows.Forms.Timer
         Dim oTimer As New System.Windows.Forms.Timer With {.Interval = 50}
         AddHandler oTimer.Tick, AddressOf Tick
         oTimer.Start()
+        Return oTimer
+    End Function
+
+    Private Function Execute(ByVal action As Action) As Exception
+        Dim oError As Exception = Nothing
+        Reset()
+        Try
+            action()
+        Catch ex As Exception
+            oError = ex
+        End Try
+        ' A failure while answering a dialog comes first: it explains the rest
+        Return If(oDialogError, oError)
+    End Function
+
+    Private Sub Loop_()
+        NewTimer()
         For Each oAction As Action In oQueue.GetConsumingEnumerable()
-            Reset()
             oAction()
         Next
     End Sub
 
+    ''' <summary>The dialog on top: the last modal form opened that is still shown.</summary>
+    Private Function TopDialog() As Form
+        Return Application.OpenForms.Cast(Of Form).LastOrDefault(Function(f) f.Visible AndAlso f.Modal)
+    End Function
+
     Private Sub Tick(ByVal sender As Object, ByVal e As EventArgs)
-        For Each oForm As Form In Application.OpenForms.Cast(Of Form).ToList()
-            If Not oForm.Visible Then Continue For
-            If oForm.GetType.Name = "MessageBoxForm" Then
-                Dim oText As FieldInfo = oForm.GetType.GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
-                Messages.Add(CStr(oText.GetValue(oForm)))
-                Dim oButtons As List(Of Button) = oForm.Controls.OfType(Of Button).ToList()
-                Dim oButton As Button = oButtons.FirstOrDefault(Function(b) b.Text.Replace("&", "") = Answer)
-                If oButton Is Nothing Then oButton = oButtons.First()
-                oButton.PerformClick()
-            ElseIf oForm.Modal AndAlso oAnswered.Add(oForm) Then
-                ' Answered later, so that a message box the answer opens is seen by this timer
-                Dim oHandler As Action(Of Form) = If(OnDialog, Sub(f As Form) f.Close())
-                oForm.BeginInvoke(Sub() oHandler(oForm))
-            End If
-        Next
+        oAnswered.RemoveWhere(Function(f) Not f.Visible)
+        Dim oDialog As Form = TopDialog()
+        If oDialog Is Nothing OrElse Not CBool(oShown.GetValue(oDialog)) OrElse Not oAnswered.Add(oDialog) Then Exit Sub
+        ' Answered from the dialog's own message loop, which has started by then, so that a message
+        ' box that the answer opens is seen by this timer too
+        oDialog.BeginInvoke(Sub()
+                                ' Another dialog came on top meanwhile: that one is answered first
+                                If TopDialog() IsNot oDialog Then
+                                    oAnswered.Remove(oDialog)
+                                    Exit Sub
+                                End If
+                                Try
+                                    If oDialog.GetType.Name = "MessageBoxForm" Then
+                                        AnswerMessageBox(oDialog)
+                                    ElseIf OnDialog Is Nothing Then
+                                        oDialog.Close()
+                                    Else
+                                        OnDialog(oDialog)
+                                    End If
+                                Catch ex As Exception
+                                    oDialogError = ex
+                                    oDialog.Close()
+                                Finally
+                                    ' Closed: it may be shown again
+                                    If Not oDialog.Visible Then oAnswered.Remove(oDialog)
+                                End Try
+                            End Sub)
+    End Sub
+
+    Private Sub AnswerMessageBox(ByVal oBox As Form)
+        Dim oText As FieldInfo = oBox.GetType.GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
+        Messages.Add(CStr(oText.GetValue(oBox)))
+        Dim oButtons As List(Of Button) = oBox.Controls.OfType(Of Button).ToList()
+        Dim oButton As Button = oButtons.FirstOrDefault(Function(b) b.Text.Replace("&", "") = Answer)
+        If oButton Is Nothing Then oButton = oButtons.First()
+        oButton.PerformClick()
     End Sub
 
 End Module
