@@ -298,9 +298,9 @@ Public Class frmMenu
 
             Dim s As String = Files.InputFile
 
-            ' Only the exact placeholder folder text is replaced. Path.GetDirectoryName returns it
-            ' with no trailing backslash, and the comparison is case-sensitive.
-            If Path.GetDirectoryName(s) = "C:\__USER_WORKING_DIRECTORY__" Then
+            ' Only the exact placeholder folder is replaced, read as this system reads paths. The
+            ' comparison is case-sensitive.
+            If Path.GetDirectoryName(s) = Path.GetDirectoryName("C:\__USER_WORKING_DIRECTORY__\") Then
 
                 ' sApplicationFolder is joined without a separator, so it must end with "\". For
                 ' example, "C:\App\" and "sample.csv" give "C:\App\sample.csv".
@@ -315,7 +315,7 @@ Public Class frmMenu
 
             Dim s As String = Files.OutputFile
 
-            If Path.GetDirectoryName(s) = "C:\__USER_WORKING_DIRECTORY__" Then
+            If Path.GetDirectoryName(s) = Path.GetDirectoryName("C:\__USER_WORKING_DIRECTORY__\") Then
 
                 Files.OutputFile = ProgramInfo.sApplicationFolder & Path.GetFileName(s)
 

@@ -927,7 +927,7 @@ Module modGEPlot
         ' 500000 is the UTM false easting, so dXeast is the distance from the central meridian.
         dXeast = dXUTM - 500000
         If bSouthHemi Then
-            dYNorth = dYUTM - 10000
+            dYNorth = dYUTM - 10000000
         Else
             dYNorth = dYUTM
         End If

@@ -55,14 +55,16 @@ Friend Module Ui
         Dim oAlone As Thread = StartThread(Sub()
                                                Using oTimer As System.Windows.Forms.Timer = NewTimer()
                                                    oError = Execute(action)
-                                                   ' Mono keeps the quit that Application.Exit posts for the next
-                                                   ' message loop of any thread: this dialog takes it
-                                                   Using oLast As New Form
-                                                       oLast.ShowDialog()
-                                                   End Using
                                                End Using
                                            End Sub)
         If Not oAlone.Join(TimeSpan.FromMinutes(3)) Then Throw New TimeoutException("The test thread did not finish.")
+        ' Mono keeps the quit that Application.Exit posts for a later message loop: a dialog of the
+        ' test thread takes it, rather than the next test's
+        Run(Sub()
+                Using oLast As New Form
+                    oLast.ShowDialog()
+                End Using
+            End Sub)
         If oError IsNot Nothing Then Throw New Exception(oError.Message, oError)
     End Sub
 
