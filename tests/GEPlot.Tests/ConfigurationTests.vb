@@ -64,6 +64,37 @@ Public Class ConfigurationTests
                End Sub)
     End Sub
 
+    <Fact>
+    Public Sub Levels_SavedToAFileLoadBack()
+        Ui.Run(Sub()
+                   Initialise()
+                   Options.PlotType = PlotType.Grids.ToString
+                   Ui.FileName = NewFolder() & "/levels.csv"
+                   Dim sRows() As String = Nothing
+                   DialogTests.Drive(New GEPlot.frmLevels, Sub(f)
+                                                               f.txtInitialValue.Text = "1.5"
+                                                               f.txtFinalValue.Text = "2.5"
+                                                               f.txtHeight.Text = "100"
+                                                               f.btnFillColor.BackColor = Drawing.Color.FromArgb(0, 128, 255)
+                                                               f.txtCaption.Text = "shallow"
+                                                               f.btnAdd.PerformClick()
+                                                               f.btnSaveLevels.PerformClick()
+                                                               f.btnRemoveAll.PerformClick()
+                                                               f.btnLoadLevels.PerformClick()
+                                                               sRows = Rows(f)
+                                                               f.btnOk.PerformClick()
+                                                           End Sub)
+
+                   Assert.Equal({"From,To,FillR,FillG,FillB,LineR,LineG,LineB,Opacity,Width,Height,Caption", "1.5,2.5,0,128,255,255,255,255,1,1,100,shallow"},
+                                File.ReadAllLines(Ui.FileName))
+                   Assert.Equal({"1.5"}, sRows)
+                   Assert.Equal(1, iLevels)
+                   Assert.Equal(128, Levels(0).FillColor.G)
+                   Assert.Equal(100.0, Levels(0).Height)
+                   Assert.Equal("shallow", Levels(0).Caption)
+               End Sub)
+    End Sub
+
     Private Shared Function LevelLine(ByVal i As Integer) As String
         Return (i * 10).ToString & "," & (i * 10 + 10).ToString & ",255,0,0,0,0,255,50,2,0,Level " & i
     End Function
@@ -231,15 +262,29 @@ Public Class ConfigurationTests
     End Sub
 
     <Fact>
-    Public Sub Help_AboutUpdatesAndUsersGuide()
+    Public Sub Registration_WithARefusedKeyEndsTheProcess()
+        Dim oStart As New ProcessStartInfo("mono", """" & Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "GEPlot.Tests.exe") & """ register") With {.UseShellExecute = False, .RedirectStandardError = True}
+        Using oChild As Process = Process.Start(oStart)
+            Dim sError As String = oChild.StandardError.ReadToEnd()
+            Assert.True(oChild.WaitForExit(120000))
+            Assert.True(oChild.ExitCode = 1, sError)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Help_AboutUpdatesWebAndUsersGuide()
         Ui.Run(Sub()
                    Initialise()
                    Dim sAbout As String = Nothing
                    DialogTests.Drive(New GEPlot.frmAbout, Sub(f) sAbout = f.lblProductName.Text & " " & f.lblVersion.Text)
                    Menu.CheckForUpdatesToolStripMenuItem.PerformClick()
+                   ' No network here: any request goes to a closed port of this machine
+                   Net.WebRequest.DefaultWebProxy = New Net.WebProxy("http://127.0.0.1:9")
+                   Menu.WebToolStripMenuItem.PerformClick()
 
                    Assert.Equal("GEPlot Version 1.0.0.0 (" & ProgramInfo.sVersione & ")", sAbout)
-                   Assert.Equal("To be able to use the update function, you need to be" & Environment.NewLine & "running a licensed version of GEPlot", Ui.Messages.Single())
+                   Assert.Equal("To be able to use the update function, you need to be" & Environment.NewLine & "running a licensed version of GEPlot", Ui.Messages(0))
+                   Assert.StartsWith("Unable to connect to Internet.", Ui.Messages(1))
                    ' The guide is the README, beside the program
                    Assert.Equal(ProgramInfo.sApplicationFolder & "README.md", ProgramInfo.sUserGuide)
                    Assert.Contains("# GEPlot", File.ReadAllText(AppDomain.CurrentDomain.BaseDirectory & "/README.md"))

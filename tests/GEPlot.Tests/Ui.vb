@@ -22,11 +22,14 @@ Friend Module Ui
     Public Answer As String
     ''' <summary>Called with each modal form that is not a message box; Nothing: the form closes.</summary>
     Public OnDialog As Action(Of Form)
+    ''' <summary>File chosen in the next open or save file dialogs.</summary>
+    Public FileName As String
 
     Public Sub Reset()
         Messages.Clear()
         Answer = Nothing
         OnDialog = Nothing
+        FileName = Nothing
         oAnswered.Clear()
         oDialogError = Nothing
     End Sub
@@ -122,6 +125,8 @@ Friend Module Ui
                                 Try
                                     If oDialog.GetType.Name = "MessageBoxForm" Then
                                         AnswerMessageBox(oDialog)
+                                    ElseIf oDialog.GetType.Name = "DialogForm" Then
+                                        AnswerFileDialog(oDialog)
                                     ElseIf OnDialog Is Nothing Then
                                         oDialog.Close()
                                     Else
@@ -135,6 +140,12 @@ Friend Module Ui
                                     If Not oDialog.Visible Then oAnswered.Remove(oDialog)
                                 End Try
                             End Sub)
+    End Sub
+
+    Private Sub AnswerFileDialog(ByVal oDialog As Form)
+        Dim oName As ComboBox = oDialog.Controls.OfType(Of ComboBox).First(Function(c) c.GetType Is GetType(ComboBox) AndAlso Not c.Text.Contains("(*."))
+        oName.Text = FileName
+        oDialog.Controls.OfType(Of Button).First(Function(b) b.Text = "Save" Or b.Text = "Open").PerformClick()
     End Sub
 
     Private Sub AnswerMessageBox(ByVal oBox As Form)
