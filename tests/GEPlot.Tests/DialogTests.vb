@@ -66,6 +66,22 @@ Public Class DialogTests
     End Sub
 
     <Fact>
+    Public Sub InputOutput_OutputTakesTheExtensionOfTheChosenFilter()
+        Ui.Run(Sub()
+                   Initialise()
+                   Dim sDir As String = NewFolder()
+                   Dim sOutput As String = Nothing
+                   ' The first filter is Google Earth .kml
+                   Ui.FileName = sDir & "/plot.kmz"
+                   Drive(New GEPlot.frmInputOutput, Sub(f)
+                                                        f.btnOutputFile.PerformClick()
+                                                        sOutput = f.txtOutputFile.Text
+                                                    End Sub)
+                   Assert.Equal(sDir & "\plot.kml", sOutput)
+               End Sub)
+    End Sub
+
+    <Fact>
     Public Sub InputOutput_PreLoadReadsTheMeshAndWritesTheStatistics()
         Ui.Run(Sub()
                    Dim sDir As String = NewFolder()
