@@ -272,7 +272,7 @@ Public Class ConfigurationTests
     End Sub
 
     <Fact>
-    Public Sub Help_AboutUpdatesWebAndUsersGuide()
+    Public Sub Help_AboutUpdatesWebFeedbackAndUsersGuide()
         Ui.Run(Sub()
                    Initialise()
                    Dim sAbout As String = Nothing
@@ -281,10 +281,13 @@ Public Class ConfigurationTests
                    ' No network here: any request goes to a closed port of this machine
                    Net.WebRequest.DefaultWebProxy = New Net.WebProxy("http://127.0.0.1:9")
                    Menu.WebToolStripMenuItem.PerformClick()
+                   Menu.FeedbackToolStripMenuItem.PerformClick()
 
                    Assert.Equal("GEPlot Version 1.0.0.0 (" & ProgramInfo.sVersione & ")", sAbout)
                    Assert.Equal("To be able to use the update function, you need to be" & Environment.NewLine & "running a licensed version of GEPlot", Ui.Messages(0))
                    Assert.StartsWith("Unable to connect to Internet.", Ui.Messages(1))
+                   ' No mail program here
+                   Assert.StartsWith("Error opening email program.", Ui.Messages(2))
                    ' The guide is the README, beside the program
                    Assert.Equal(ProgramInfo.sApplicationFolder & "README.md", ProgramInfo.sUserGuide)
                    Assert.Contains("# GEPlot", File.ReadAllText(AppDomain.CurrentDomain.BaseDirectory & "/README.md"))

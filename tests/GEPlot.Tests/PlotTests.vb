@@ -131,6 +131,24 @@ Public Class PlotTests
                End Sub)
     End Sub
 
+    <Fact>
+    Public Sub Output_OpensTheStatisticsFileOfTheInput()
+        Ui.Run(Sub()
+                   Dim sDir As String = NewFolder()
+                   Configure(WriteGrid(sDir & "/grid.txt", 4, 3), sDir & "/grid.kml", 4, 3)
+                   InputDefined.bInputOutput = True
+                   GEPlot.modGEPlot.EnableDisableMenu()
+                   Menu.tsmiOutput.PerformClick()
+                   Assert.StartsWith("Unable to load the statistics file" & vbCrLf & sDir & "\grid_stat.txt", Ui.Messages.Single())
+
+                   Assert.True(bPreLoadData(Menu.pgbProgress, Menu.lblStatus))
+                   Ui.Messages.Clear()
+                   Menu.tsmiOutput.PerformClick()
+                   ' Found, and handed to the program that opens it (none here)
+                   Assert.DoesNotContain(Ui.Messages, Function(m) m.StartsWith("Unable to load"))
+               End Sub)
+    End Sub
+
     <Theory>
     <InlineData("32 T", 500000.0, 5000000.0, 45.1535, 9.0)>
     <InlineData("33 G", 500000.0, 5000000.0, -45.1535, 15.0)>
