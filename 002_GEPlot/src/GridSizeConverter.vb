@@ -58,7 +58,7 @@ Inherits ExpandableObjectConverter
         If destinationType Is GetType(clsGridSize) Then
             Return True
         End If
-        Return MyBase.CanConvertFrom(context, destinationType)
+        Return MyBase.CanConvertTo(context, destinationType)
     End Function
 
 End Class

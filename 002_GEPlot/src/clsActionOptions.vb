@@ -238,7 +238,7 @@ End Class
 ''' Drop-down of border widths for BorderWidth, built the same way as PlotsTypeList.
 ''' </summary>
 Public Class LineWidthList
-    Inherits System.ComponentModel.StringConverter
+    Inherits System.ComponentModel.Int16Converter
 
     Private m_LineWidth() As Short = New Short() {1, 2, 3, 4, 5, 6, 7, 8, 9, 10}
     Public Overloads Overrides Function GetStandardValues(ByVal context As System.ComponentModel.ITypeDescriptorContext) As System.ComponentModel.TypeConverter.StandardValuesCollection

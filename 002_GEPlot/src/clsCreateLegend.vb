@@ -238,6 +238,7 @@ Friend Class clsCreateLegend
                     Dim pen As New Pen(m_lOutlineColors(j), m_iThickness)
                     ' Lines mode draws a diagonal across the square cell instead of a box.
                     g.Drawline(pen, rX1, rY1, rX1 + m_rSquareSize, rY1 + m_rSquareSize)
+                    pen.Dispose()
                 Else
                     'plots the square
                     If m_bFill Then
@@ -245,11 +246,14 @@ Friend Class clsCreateLegend
                         Dim brh As New SolidBrush(m_lFillColors(j))
                         g.DrawRectangle(pen, rX1, rY1, m_rSquareSize, m_rSquareSize)
                         g.FillRectangle(brh, rX1, rY1, m_rSquareSize, m_rSquareSize)
+                        pen.Dispose()
+                        brh.Dispose()
                     End If
                     ' Drawn after the fill so the outline stays on top.
                     If m_bOutline Then
                         Dim pen As New Pen(m_lOutlineColors(j), m_iThickness)
                         g.DrawRectangle(pen, rX1, rY1, m_rSquareSize, m_rSquareSize)
+                        pen.Dispose()
                     End If
                 End If
                 'sets the position (x coord) of the label
@@ -259,12 +263,14 @@ Friend Class clsCreateLegend
                 If m_bSingleColor Then
                     Dim brhlabel As New SolidBrush(m_lSingleColor)
                     g.DrawString(m_sLevelCaptions(j), fntLeg, brhlabel, rX1, rY1)
+                    brhlabel.Dispose()
                 Else
                     Dim brhlabel As New SolidBrush(m_lLabelColors(j))
                     g.DrawString(m_sLevelCaptions(j), fntLeg, brhlabel, rX1, rY1)
+                    brhlabel.Dispose()
                 End If
-                ' Each level row is m_rSquareSize tall, while GetWidth reserves 20 pixels per
-                ' level; rows that run past the bitmap edge are clipped.
+                ' Each level row is m_rSquareSize tall, and GetWidth reserves at least that per
+                ' level.
                 rY1 = rY1 + m_rSquareSize
             Next
 
@@ -296,6 +302,11 @@ Friend Class clsCreateLegend
 
             'saves the image
             bmpLeg.Save(m_sFileBMP.Replace("\"c, IO.Path.DirectorySeparatorChar), ImageFormat.Bmp)
+            g.Dispose()
+            bmpLeg.Dispose()
+            bmpPicWM.Dispose()
+            fntLeg.Dispose()
+            brhLeg.Dispose()
             bmpLeg = Nothing
 
         Catch ex As Exception
@@ -314,7 +325,7 @@ Friend Class clsCreateLegend
     ''' </summary>
     Private Sub GetWidth(ByVal fntLeg As Font)
 
-        Dim i, j As Byte
+        Dim i, j As Integer
 
         'creates a bitmap and a graphics object (used to measure the labels)
         Dim bmpLeg As Object = New Bitmap(800, 600, PixelFormat.Format32bppArgb)
@@ -338,11 +349,14 @@ Friend Class clsCreateLegend
             Dim LabelSizeold As SizeF = g.MeasureString(m_sLevelCaptions(j), fntLeg)
             Dim lWidth As Integer = CInt(LabelSizeold.Width)
             Dim imax As Integer = CInt(50.0F + lWidth)
-            ' A fixed 20 pixels per level row, independent of font height and square size.
-            m_BitmapH = CInt(m_BitmapH + 20.0F)
+            ' 20 pixels per level row, or the square size when it is larger, independent of font
+            ' height.
+            m_BitmapH = CInt(m_BitmapH + Math.Max(20.0F, m_rSquareSize))
             m_BitmapW = Math.Max(imax, m_BitmapW)
         Next
 
+        g.Dispose()
+        bmpLeg.Dispose()
         bmpLeg = Nothing
         g = Nothing
 

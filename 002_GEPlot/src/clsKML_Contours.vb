@@ -499,7 +499,7 @@ Friend Class clsKML_Contours
     Private Sub WriteLogo(ByVal iFn As Integer)
 
         PrintLine(iFn, "  <!-- Begin Screen Overlay -->")
-        PrintLine(iFn, "  <ScreenOverlay id='idLegend'>")
+        PrintLine(iFn, "  <ScreenOverlay id='idLogo'>")
         PrintLine(iFn, "    <name>Logo</name>")
         PrintLine(iFn, "    <description></description>")
         PrintLine(iFn, "    <Icon>")
@@ -555,7 +555,7 @@ Friend Class clsKML_Contours
         sDescription = sCreateDescription()
 
         PrintLine(iFn, "<?xml version='1.0' encoding='UTF-8'?>")
-        PrintLine(iFn, "<kml xmlns='http://earth.google.com/kml/2.1'>")
+        PrintLine(iFn, "<kml xmlns='http://earth.google.com/kml/2.1' xmlns:gx='http://www.google.com/kml/ext/2.2'>")
         PrintLine(iFn, "<Document>")
         PrintLine(iFn, "<open>1</open>")
         If Trim(m_sTitle) <> String.Empty Then

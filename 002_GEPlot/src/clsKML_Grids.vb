@@ -443,66 +443,73 @@ Friend Class clsKML_Grids
 
     'Open the output file
     FileOpen(iFn, m_sFile, OpenMode.Output)
+    Try
 
-    ' -------------------------------------------------------------------------
-    '   Writes the file headers
-    ' -------------------------------------------------------------------------
+      ' -------------------------------------------------------------------------
+      '   Writes the file headers
+      ' -------------------------------------------------------------------------
 
-    'Writes the overall document headers and metadata
-    WriteHeaders(iFn)
+      'Writes the overall document headers and metadata
+      WriteHeaders(iFn)
 
-    ' -------------------------------------------------------------------------
-    '   Writes the screen logo if required
-    ' -------------------------------------------------------------------------
+      ' -------------------------------------------------------------------------
+      '   Writes the screen logo if required
+      ' -------------------------------------------------------------------------
 
-    If Trim$(m_sLogoURL) <> vbNullString Then
-      ' The logo and legend are skipped when their URL is blank. Trim$ of Nothing gives an empty
-      ' string, so an unset URL is skipped too.
-      WriteLogo(iFn)
-    End If
+      If Trim$(m_sLogoURL) <> vbNullString Then
+        ' The logo and legend are skipped when their URL is blank. Trim$ of Nothing gives an empty
+        ' string, so an unset URL is skipped too.
+        WriteLogo(iFn)
+      End If
 
-    ' -------------------------------------------------------------------------
-    '   Writes the legend if required
-    ' -------------------------------------------------------------------------
+      ' -------------------------------------------------------------------------
+      '   Writes the legend if required
+      ' -------------------------------------------------------------------------
 
-    If Trim$(m_sLegendURL) <> vbNullString Then
-      WriteOverlay(iFn)
-    End If
+      If Trim$(m_sLegendURL) <> vbNullString Then
+        WriteOverlay(iFn)
+      End If
 
-    ' -------------------------------------------------------------------------
-    '   Writes the individual levels STYLE definitions
-    ' -------------------------------------------------------------------------
+      ' -------------------------------------------------------------------------
+      '   Writes the individual levels STYLE definitions
+      ' -------------------------------------------------------------------------
 
-    WriteStyles(iFn)
+      WriteStyles(iFn)
 
-    ' -------------------------------------------------------------------------
-    '   Writes a "look-at" element to determine the view when the file will be
-    '   loaded in Google Earth
-    ' -------------------------------------------------------------------------
+      ' -------------------------------------------------------------------------
+      '   Writes a "look-at" element to determine the view when the file will be
+      '   loaded in Google Earth
+      ' -------------------------------------------------------------------------
 
-    If m_bUseView = True Then
-      WriteLookAt(iFn)
-    End If
+      If m_bUseView = True Then
+        WriteLookAt(iFn)
+      End If
 
-    ' -------------------------------------------------------------------------
-    '   Writes the actual geometric elements
-    ' -------------------------------------------------------------------------
+      ' -------------------------------------------------------------------------
+      '   Writes the actual geometric elements
+      ' -------------------------------------------------------------------------
 
-    WriteGrids(iFn)
+      WriteGrids(iFn)
 
-    ' -------------------------------------------------------------------------
-    '   Writes the domain
-    ' -------------------------------------------------------------------------
+      ' -------------------------------------------------------------------------
+      '   Writes the domain
+      ' -------------------------------------------------------------------------
 
-    If m_bDrawDomain = True Then
-      WriteDomain(iFn)
-    End If
+      If m_bDrawDomain = True Then
+        WriteDomain(iFn)
+      End If
 
-    ' -------------------------------------------------------------------------
-    '   Writes the footer
-    ' -------------------------------------------------------------------------
+      ' -------------------------------------------------------------------------
+      '   Writes the footer
+      ' -------------------------------------------------------------------------
 
-    WriteClosure(iFn)
+      WriteClosure(iFn)
+
+    Catch ex As Exception
+      ' The file is closed before the error reaches the caller, so it is not left open.
+      FileClose(iFn)
+      Throw
+    End Try
 
   End Sub
 
@@ -649,7 +656,7 @@ Friend Class clsKML_Grids
     ' -------------------------------------------------------------------------
 
     PrintLine(iFn, "  <!-- Begin Screen Overlay -->")
-    PrintLine(iFn, "  <ScreenOverlay id='idLegend'>")
+    PrintLine(iFn, "  <ScreenOverlay id='idLogo'>")
     PrintLine(iFn, "    <name>Logo</name>")
     PrintLine(iFn, "    <description></description>")
     PrintLine(iFn, "    <Icon>")
@@ -702,7 +709,7 @@ Friend Class clsKML_Grids
     '   general caption
     ' ---------------------------------------------------------------------------
     PrintLine(iFn, "<?xml version='1.0' encoding='UTF-8'?>")
-    PrintLine(iFn, "<kml xmlns='http://earth.google.com/kml/2.1'>")
+    PrintLine(iFn, "<kml xmlns='http://earth.google.com/kml/2.1' xmlns:gx='http://www.google.com/kml/ext/2.2'>")
     PrintLine(iFn, "<Document>")
     PrintLine(iFn, "<open>1</open>")
 
@@ -796,7 +803,7 @@ Friend Class clsKML_Grids
       sDesc &= "<td>" & Me.m_VariableUnits.Trim() & "</td></tr>"
     End If
     ' The level range is shown only when no caption is given for that level.
-    If sCaption.Trim = String.Empty Then
+    If Trim$(sCaption) = String.Empty Then
       sDesc &= "<tr><td><b>Value</b></td>"
       sDesc &= "<td>" & dLevelFrom.ToString & " - " & dLevelTo.ToString & "</td></tr>"
     Else

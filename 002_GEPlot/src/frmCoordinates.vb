@@ -123,24 +123,24 @@ Public Class frmCoordinates
         'UTM reference anchorage
         If cmbInputCoordinatesType.Text = CoordinatesType.Non_UTM_metric.ToString Then
 
-            ' OrElse stops CDbl from running on blank text. A value of zero or below counts as
-            ' missing.
-            If Trim(txtUserX.Text) = String.Empty OrElse CDbl(txtUserX.Text) <= 0 Then
+            ' OrElse stops CDbl from running on text that is not a number. A value of zero or
+            ' below counts as missing.
+            If Not IsNumeric(txtUserX.Text) OrElse CDbl(txtUserX.Text) <= 0 Then
                 sEM = "Insert a positive value for the X user reference point."
                 errPrv.SetError(txtUserX, sEM)
             End If
 
-            If Trim(txtUserY.Text) = String.Empty OrElse CDbl(txtUserY.Text) <= 0 Then
+            If Not IsNumeric(txtUserY.Text) OrElse CDbl(txtUserY.Text) <= 0 Then
                 sEM = "Insert a positive value for the Y user reference point."
                 errPrv.SetError(txtUserY, sEM)
             End If
 
-            If Trim(txtUTMX.Text) = String.Empty OrElse CDbl(txtUTMX.Text) <= 0 Then
+            If Not IsNumeric(txtUTMX.Text) OrElse CDbl(txtUTMX.Text) <= 0 Then
                 sEM = "Insert a positive value for the X UTM reference point."
                 errPrv.SetError(txtUTMX, sEM)
             End If
 
-            If Trim(txtUTMY.Text) = String.Empty OrElse CDbl(txtUTMY.Text) <= 0 Then
+            If Not IsNumeric(txtUTMY.Text) OrElse CDbl(txtUTMY.Text) <= 0 Then
                 sEM = "Insert a positive value for the Y UTM reference point."
                 errPrv.SetError(txtUTMY, sEM)
             End If
@@ -153,7 +153,7 @@ Public Class frmCoordinates
             'grid parameters for Grids and Contours
             Dim sTot As String = String.Empty
 
-            If Trim(txtGridSizeX.Text) = String.Empty OrElse CDbl(txtGridSizeX.Text) <= 0 Then
+            If Not IsNumeric(txtGridSizeX.Text) OrElse CDbl(txtGridSizeX.Text) <= 0 Then
                 sEM = "Insert a positive value for grid size along X."
                 errPrv.SetError(txtGridSizeX, sEM)
             Else
@@ -163,14 +163,14 @@ Public Class frmCoordinates
                 If CDbl(txtGridSizeX.Text) < 499.9 Then sTot = sTot & "Grid size along X cannot be smaller than 500 m" & vbCrLf
             End If
 
-            If Trim(txtGridSizeY.Text) = String.Empty OrElse CDbl(txtGridSizeY.Text) <= 0 Then
+            If Not IsNumeric(txtGridSizeY.Text) OrElse CDbl(txtGridSizeY.Text) <= 0 Then
                 sEM = "Insert a positive value for grid size along Y."
                 errPrv.SetError(txtGridSizeY, sEM)
             Else
                 If CDbl(txtGridSizeY.Text) < 499.9 Then sTot = sTot & "Grid size along Y cannot be smaller than 500 m" & vbCrLf
             End If
 
-            If Trim(txtPointsX.Text) = String.Empty OrElse CInt(txtPointsX.Text) <= 0 Then
+            If Not IsNumeric(txtPointsX.Text) OrElse CInt(txtPointsX.Text) <= 0 Then
                 sEM = "Insert a positive value for for the number of points along X."
                 errPrv.SetError(txtPointsX, sEM)
             Else
@@ -178,7 +178,7 @@ Public Class frmCoordinates
                 If CInt(txtPointsX.Text) > 60 Then sTot = sTot & "Number of points along X must be smaller than 60" & vbCrLf
             End If
 
-            If Trim(txtPointsY.Text) = String.Empty OrElse CInt(txtPointsY.Text) <= 0 Then
+            If Not IsNumeric(txtPointsY.Text) OrElse CInt(txtPointsY.Text) <= 0 Then
                 sEM = "Insert a positive value for for the number of points along Y."
                 errPrv.SetError(txtPointsY, sEM)
             Else

@@ -35,7 +35,8 @@ Public Class frmDomain
 
     Private Sub btnOk_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnOk.Click
         Domain.DrawDomain = chkShowDomainBorder.Checked
-        Domain.BorderWidth = CShort(CInt(cmbBorderWidth.Text))
+        ' With no width selected, as when the stored one is not 1 to 10, the stored width stays.
+        If cmbBorderWidth.Text <> String.Empty Then Domain.BorderWidth = CShort(CInt(cmbBorderWidth.Text))
         Domain.BorderColor.R = CType(btnBorderColor.BackColor.R, Byte)
         Domain.BorderColor.G = CType(btnBorderColor.BackColor.G, Byte)
         Domain.BorderColor.B = CType(btnBorderColor.BackColor.B, Byte)
@@ -44,6 +45,11 @@ Public Class frmDomain
         EnableDisableMenu()
         FillSummary(My.Forms.frmMenu.rtfInputSummary)
         Me.Close()
+    End Sub
+
+    Private Sub chkShowDomainBorder_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chkShowDomainBorder.CheckedChanged
+        cmbBorderWidth.Enabled = chkShowDomainBorder.Checked
+        btnBorderColor.Enabled = chkShowDomainBorder.Checked
     End Sub
 
     Private Sub btnBorderColor_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnBorderColor.Click

@@ -93,6 +93,7 @@ Public Class frmExcel
             Dim sError As String
             sError = "Error reading file " & Files.InputFile & vbCrLf & ex.Message
             IssueErrorMessage(sError)
+            If Not oApp Is Nothing Then oApp.Quit()
         Finally
             ReleaseComObject(oApp)
         End Try
@@ -109,13 +110,16 @@ Public Class frmExcel
     Private Sub FillCombos()
         'fill the columns combo
 
-        Dim oApp As Object = CreateObject("Excel.Application")
-        oApp.Workbooks.Open(FileName:=Files.InputFile)
-        ' The workbook is opened again here because FillComboWorksheets has already quit its own
-        ' Excel instance.
-        Dim objSheet As Object = oApp.Sheets(iSheet)
+        Dim oApp As Object = Nothing
+        Dim objSheet As Object = Nothing
 
         Try
+            oApp = CreateObject("Excel.Application")
+            oApp.Workbooks.Open(FileName:=Files.InputFile)
+            ' The workbook is opened again here because FillComboWorksheets has already quit its own
+            ' Excel instance.
+            objSheet = oApp.Sheets(iSheet)
+
             'number of rows
             Dim iRows As Integer = CInt(objSheet.UsedRange.Rows.count)
             'number of columns
@@ -129,7 +133,7 @@ Public Class frmExcel
                 sMessage = "At least three columns are needed, one for X, one for Y and one for values." & vbCrLf & "Be sure that the selected sheet is the one containing the data."
                 MessageBox.Show(sMessage, "GEPlot", MessageBoxButtons.OK, MessageBoxIcon.Warning)
 
-                oApp.ActiveWorkbook.Close(True)
+                oApp.ActiveWorkbook.Close(False)
                 oApp.Quit()
                 'release COM object(s)
                 If Not objSheet Is Nothing Then
@@ -145,7 +149,7 @@ Public Class frmExcel
                 sMessage = "Excel sheet does not contain data."
                 MessageBox.Show(sMessage, "GEPlot", MessageBoxButtons.OK, MessageBoxIcon.Warning)
 
-                oApp.ActiveWorkbook.Close(True)
+                oApp.ActiveWorkbook.Close(False)
                 oApp.Quit()
                 'release COM object(s)
                 If Not objSheet Is Nothing Then
@@ -203,6 +207,7 @@ Public Class frmExcel
             "Please note that you need MS Excel installed on your PC." & vbCrLf & _
             "If you do not have MS Excel, try to load the data in other formats."
             IssueErrorMessage(sError)
+            If Not oApp Is Nothing Then oApp.Quit()
             Me.Close()
         Finally
             If Not objSheet Is Nothing Then
@@ -227,9 +232,9 @@ Public Class frmExcel
         Dim iY As Integer = cmbY.SelectedIndex
         Dim iValues As Integer = cmbValues.SelectedIndex
 
-        ' This also rejects two combos left on the placeholder at index 0, since their indexes are
-        ' equal.
-        If iX = iY Or iX = iValues Or iY = iValues Then
+        ' A combo left on the placeholder at index 0 names no worksheet column, so it is rejected
+        ' too.
+        If iX = iY Or iX = iValues Or iY = iValues Or iX = 0 Or iY = 0 Or iValues = 0 Then
             Dim sMessage As String
             sMessage = "Coordinates and values cannot be in the same fields." & vbCrLf & "Please modify your selection."
             MessageBox.Show(sMessage, "GEPlot", MessageBoxButtons.OK, MessageBoxIcon.Warning)

@@ -103,8 +103,8 @@ Public Class frmInputOutput
             errPrv.SetError(txtOutputFile, sMsg)
         End If
 
-        If Not sExtension = ".grd" And Not sExtension = ".xls" Then
-            If Trim(txtHeaders.Text) = String.Empty Then
+        If Not sExtension = ".grd" And Not sExtension = ".xls" And Not sExtension = ".xlsx" Then
+            If Not IsNumeric(txtHeaders.Text) Then
                 sMsg = "Insert a non negative integer value for the number of header records."
                 errPrv.SetError(txtHeaders, sMsg)
             End If
@@ -137,7 +137,8 @@ Public Class frmInputOutput
 
         ' Files is written only after every check passes, so a rejected attempt leaves the stored
         ' settings unchanged.
-        Files.Headers = CInt(txtHeaders.Text)
+        ' The header box of a grid or Excel input is not checked, and left empty it counts as 0.
+        Files.Headers = CInt(Val(txtHeaders.Text))
         Files.InputFile = txtInputFile.Text
         Files.OutputFile = txtOutputFile.Text
         Files.Separator = cmbSeparator.Text
@@ -247,7 +248,7 @@ Public Class frmInputOutput
         ' A header count is only required for delimited text.
         If Not sExtension = ".grd" And Not sExtension = ".xls" And Not sExtension = ".xlsx" Then
             'check if the headers is an integer positive number
-            If Trim(txtHeaders.Text) = String.Empty Then
+            If Not IsNumeric(txtHeaders.Text) Then
                 sMsg = "Specify the number of header records to skip."
                 MessageBox.Show(sMsg, "GEPlot", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                 Exit Sub
@@ -265,7 +266,7 @@ Public Class frmInputOutput
 
         ' These values are stored at once and stay even if the dialog is then left with Exit.
         Files.InputFile = txtInputFile.Text
-        Files.Headers = CInt(txtHeaders.Text)
+        Files.Headers = CInt(Val(txtHeaders.Text))
         Files.Separator = Me.cmbSeparator.Text
 
 

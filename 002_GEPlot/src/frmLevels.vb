@@ -107,6 +107,7 @@ Public Class frmLevels
         Next i
         btnRemoveAll.Enabled = True
         btnRemove.Enabled = True
+        btnAdd.Enabled = iLevelsIn < 10
 
     End Sub
 
@@ -207,7 +208,7 @@ Public Class frmLevels
             btnRemove.Enabled = True
             btnRemoveAll.Enabled = True
         End If
-        ' Add is disabled at ten levels; only the remove buttons enable it again.
+        ' Add is disabled at ten levels; the remove buttons and loading fewer levels enable it again.
         If iLevelsIn >= 10 Then
             btnAdd.Enabled = False
         End If
@@ -218,6 +219,13 @@ Public Class frmLevels
     ''' Clearing the selection sets iSel to -1 but leaves the editor fields as they were. The colour
     ''' buttons take the cells' BackColor.
     ''' </summary>
+    ''' <summary>
+    ''' The initial value can be edited in place; text that is not a number is not taken.
+    ''' </summary>
+    Private Sub lstViewLevels_AfterLabelEdit(ByVal sender As Object, ByVal e As System.Windows.Forms.LabelEditEventArgs) Handles lstViewLevels.AfterLabelEdit
+        If e.Label IsNot Nothing AndAlso Not IsNumeric(e.Label) Then e.CancelEdit = True
+    End Sub
+
     Private Sub lstViewLevels_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles lstViewLevels.SelectedIndexChanged
         iSel = -1
         If lstViewLevels.SelectedIndices.Count > 0 Then
@@ -292,6 +300,8 @@ Public Class frmLevels
         Dim j As Integer
         Dim vInitial As Double
         Dim vFinal As Double
+        ' ReDim Preserve below makes a new array, so this keeps the levels as they were.
+        Dim oLevelsBefore() As Level_str = Levels
         For j = 1 To iLevelsIn
             vInitial = CDbl(Me.lstViewLevels.Items(j - 1).SubItems(0).Text)
             ' vFinal is only read for grids. For contours it keeps its Double default, so
@@ -300,15 +310,9 @@ Public Class frmLevels
                 vFinal = CDbl(Me.lstViewLevels.Items(j - 1).SubItems(1).Text)
                 If vInitial > vFinal Then
                     MessageBox.Show("Initial level must be smaller than final level.", "GEPlot", MessageBoxButtons.OK, MessageBoxIcon.Information)
-                    ' Entries already copied in this pass are reset, so a failed pass leaves no
-                    ' partial levels behind.
-                    If j > 1 Then
-                        ' remove bad levels
-                        Dim ik As Integer
-                        For ik = 1 To j - 1
-                            Levels(ik - 1) = New Level_str
-                        Next ik
-                    End If
+                    ' The levels as they were before this pass are put back, so a failed pass
+                    ' leaves no partial levels behind.
+                    Levels = oLevelsBefore
                     Return False
                 End If
             End If
@@ -442,10 +446,18 @@ Public Class frmLevels
             sFillColor = astr(2) & "," & astr(3) & "," & astr(4)
             sLineColor = astr(5) & "," & astr(6) & "," & astr(7)
 
-            ' The three-argument FromArgb gives an opaque colour. Values outside 0 to 255 raise an
-            ' exception.
-            btnFillColor.BackColor = Color.FromArgb(CInt(astr(2)), CInt(astr(3)), CInt(astr(4)))
-            btnLineColor.BackColor = Color.FromArgb(CInt(astr(5)), CInt(astr(6)), CInt(astr(7)))
+            ' The three-argument FromArgb gives an opaque colour. A colour that is not a number
+            ' from 0 to 255 stops the load like a row of the wrong length.
+            Try
+                btnFillColor.BackColor = Color.FromArgb(CInt(astr(2)), CInt(astr(3)), CInt(astr(4)))
+                btnLineColor.BackColor = Color.FromArgb(CInt(astr(5)), CInt(astr(6)), CInt(astr(7)))
+            Catch ex As Exception
+                sErr = "Error reading the level file."
+                IssueErrorMessage(sErr)
+                bNoError = False
+                iLevelsIn = iLevelsIn - 1
+                Exit Do
+            End Try
             ListViewMakeRow(lstViewLevels, astr(0), _
                astr(1), sFillColor, sLineColor, _
                astr(8), astr(9), astr(10), astr(11))
@@ -457,6 +469,7 @@ Public Class frmLevels
         ' The remove buttons are enabled even if no row was read.
         btnRemoveAll.Enabled = True
         btnRemove.Enabled = True
+        btnAdd.Enabled = iLevelsIn < 10
     End Sub
     Private Sub btnFillColor_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnFillColor.Click
         PickColor(btnFillColor)

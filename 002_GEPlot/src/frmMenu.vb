@@ -675,6 +675,10 @@ Public Class frmMenu
 
                 IssueErrorMessage(sMessage)
 
+                Me.Cursor = Cursors.Default
+                Me.rtfInputSummary.Cursor = Cursors.Default
+                Me.ToolStrip1.Enabled = True
+                MenuStrip1.Enabled = True
                 Exit Sub
 
             End If
@@ -693,6 +697,10 @@ Public Class frmMenu
 
                 IssueErrorMessage(sMessage)
 
+                Me.Cursor = Cursors.Default
+                Me.rtfInputSummary.Cursor = Cursors.Default
+                Me.ToolStrip1.Enabled = True
+                MenuStrip1.Enabled = True
                 Exit Sub
 
             End If
@@ -735,12 +743,15 @@ Public Class frmMenu
 
                 lblStatus.Text = "Working: Reading data"
 
-                ' When reading fails, the cursor and menus are restored and the run stops at this
-                ' file.
+                ' When reading fails, the cursor, menus, files and title are restored and the run
+                ' stops at this file.
                 If Not bPreLoadData(Me.pgbProgress, Me.lblStatus) Then
 
                     ' Cancel creation
                     lblStatus.Visible = False
+                    Files.InputFile = sSaveFI
+                    Files.OutputFile = SaveFO
+                    PlotInfo.Title = sSaveT
 
                     'Reset cursor
                     Me.Cursor = Cursors.Default

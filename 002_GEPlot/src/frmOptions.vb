@@ -77,7 +77,7 @@ Public Class frmOptions
         Options.Outline = chkOutlinePolygons.Checked
         Options.Fill = chkFillPolygons.Checked
         Options.Tessellate = chkTessellate.Checked
-        ' bCheckInput has already confirmed the text is non-empty and greater than zero.
+        ' bCheckInput has already confirmed the text is a number greater than zero.
         Options.MultiplicationFactor = txtMultiplicationFactor.Text
         ' Tessellated output is clamped to the ground, since in KML tessellate only takes effect
         ' with clampToGround.
@@ -104,9 +104,9 @@ Public Class frmOptions
             sErrorMsg = "For a grid plot select at least an option between outline and fill polygons."
             errPrv.SetError(chkFillPolygons, sErrorMsg)
         End If
-        ' OrElse keeps CDbl from running on empty text. Both checks always run, so both error
-        ' icons can show at once.
-        If txtMultiplicationFactor.Text.Trim = String.Empty OrElse CDbl(txtMultiplicationFactor.Text) <= 0 Then
+        ' OrElse keeps CDbl from running on text that is not a number. Both checks always run, so
+        ' both error icons can show at once.
+        If Not IsNumeric(txtMultiplicationFactor.Text) OrElse CDbl(txtMultiplicationFactor.Text) <= 0 Then
             sErrorMsg = "Specify a positive value for the multiplication factor."
             errPrv.SetError(txtMultiplicationFactor, sErrorMsg)
         End If

@@ -43,36 +43,36 @@ Public Class frmView
 
         Dim strError As String = Nothing
 
-        ' OrElse stops at the empty test, so CDbl never sees blank text. All six checks always
-        ' run, so every bad field gets its own marker. strError keeps only the last message, but
-        ' only whether it is Nothing is used.
-        If txtLongitude.Text.Trim = String.Empty OrElse CDbl(txtLongitude.Text) < -180 OrElse CDbl(txtLongitude.Text) > 180 Then
+        ' OrElse stops at the number test, so CDbl never sees text that is not a number. All six
+        ' checks always run, so every bad field gets its own marker. strError keeps only the last
+        ' message, but only whether it is Nothing is used.
+        If Not IsNumeric(txtLongitude.Text) OrElse CDbl(txtLongitude.Text) < -180 OrElse CDbl(txtLongitude.Text) > 180 Then
             strError = "Insert a value in the interval [-180,180] for longitude."
             errPrv.SetError(txtLongitude, strError)
         End If
-        If txtLatitude.Text.Trim = String.Empty OrElse CDbl(txtLatitude.Text) < -90 OrElse CDbl(txtLatitude.Text) > 90 Then
+        If Not IsNumeric(txtLatitude.Text) OrElse CDbl(txtLatitude.Text) < -90 OrElse CDbl(txtLatitude.Text) > 90 Then
             strError = "Insert a value in the interval [-90,90] for latitude."
             errPrv.SetError(txtLatitude, strError)
         End If
-        If txtAltitude.Text.Trim = String.Empty OrElse CDbl(txtAltitude.Text) < 0 Then
+        If Not IsNumeric(txtAltitude.Text) OrElse CDbl(txtAltitude.Text) < 0 Then
             strError = "Insert a non negative value for altitude."
             errPrv.SetError(txtAltitude, strError)
         End If
-        If txtRange.Text.Trim = String.Empty OrElse CDbl(txtRange.Text) < 0 Then
+        If Not IsNumeric(txtRange.Text) OrElse CDbl(txtRange.Text) < 0 Then
             strError = "Insert a non negative value for range."
             errPrv.SetError(txtRange, strError)
         End If
-        If txtTilt.Text.Trim = String.Empty OrElse CDbl(txtTilt.Text) < 0 OrElse CDbl(txtTilt.Text) > 90 Then
+        If Not IsNumeric(txtTilt.Text) OrElse CDbl(txtTilt.Text) < 0 OrElse CDbl(txtTilt.Text) > 90 Then
             strError = "Insert a value in the interval [0,90] for tilt."
             errPrv.SetError(txtTilt, strError)
         End If
-        If txtHeading.Text.Trim = String.Empty OrElse CDbl(txtHeading.Text) < 0 OrElse CDbl(txtHeading.Text) > 360 Then
+        If Not IsNumeric(txtHeading.Text) OrElse CDbl(txtHeading.Text) < 0 OrElse CDbl(txtHeading.Text) > 360 Then
             strError = "Insert a value in the interval [0,360] for heading."
             errPrv.SetError(txtHeading, strError)
         End If
 
         ' Runs only when every field passed its check, so the longitude conversion here cannot hit
-        ' empty text. Answering No leaves the function without a Return, which yields False, so
+        ' text that is not a number. Answering No leaves the function without a Return, which yields False, so
         ' nothing is saved.
         If strError Is Nothing AndAlso Coordinates.CoordinatesType <> CoordinatesType.Lon_Lat.ToString Then
             Dim iUTMzone As Byte = iUTMz(CDbl(txtLongitude.Text))
@@ -149,9 +149,9 @@ Public Class frmView
         If Coordinates.CoordinatesType = CoordinatesType.Lon_Lat.ToString Then
             LonView = avgX
             LatView = avgY
-            Dim DeltaX As Double = Properties.Y.Max - Properties.Y.Min
-            ' Uses 111000 m per degree on the latitude span only. For example, a 0.5 degree span
-            ' gives 2 * 0.5 * 111000 = 111000 m.
+            Dim DeltaX As Double = System.Math.Max(Properties.X.Max - Properties.X.Min, Properties.Y.Max - Properties.Y.Min)
+            ' Uses 111000 m per degree on the larger span. For example, a 0.5 degree span gives
+            ' 2 * 0.5 * 111000 = 111000 m.
             RangeView = 2 * DeltaX * 111000
         Else
             If Coordinates.CoordinatesType = CoordinatesType.Non_UTM_metric.ToString Then

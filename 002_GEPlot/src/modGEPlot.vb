@@ -359,7 +359,7 @@ Module modGEPlot
 
         Dim iBuffer As Integer
         Dim iColumns As Integer
-        Dim oExcel As Object
+        Dim oExcel As Object = Nothing
         Dim oSheet As Object
         Dim i As Integer
         Dim h As Double
@@ -458,10 +458,10 @@ Module modGEPlot
             oExcel.Quit()
 
             'Release the previous references
-            oSheet = Nothing
             ReleaseComObject(oSheet)
-            oExcel = Nothing
+            oSheet = Nothing
             ReleaseComObject(oExcel)
+            oExcel = Nothing
 
             ' The count and inversion checks run only when every row read was numeric.
             If bError1 = False And bError2 = False And bError3 = False Then
@@ -493,10 +493,12 @@ Module modGEPlot
             sMessage = "Error reading the Excel file" + vbCrLf + _
                        Files.InputFile
             IssueErrorMessage(sMessage)
+            If Not oExcel Is Nothing Then oExcel.Quit()
+            ReleaseComObject(oExcel)
 
         End Try
 
-        Cursor.Current = Cursors.WaitCursor
+        Cursor.Current = Cursors.Default
 
     End Function
 
@@ -548,7 +550,7 @@ Module modGEPlot
 
         Dim iBuffer As Integer
         Dim iColumns As Integer
-        Dim oExcel As Object
+        Dim oExcel As Object = Nothing
         Dim oSheet As Object
         Dim i As Integer
         Dim h As Double
@@ -655,6 +657,7 @@ Module modGEPlot
                        Files.InputFile + Environment.NewLine + _
                        ex.Message
             IssueErrorMessage(sMessage)
+            If Not oExcel Is Nothing Then oExcel.Quit()
         End Try
 
         Cursor.Current = Cursors.Default
@@ -674,10 +677,10 @@ Module modGEPlot
         Dim dDx As Double
         Dim dDy As Double
         Dim iTotal As Integer
+        Dim f As Short
 
         Try
 
-            Dim f As Short
             f = FreeFile()
 
             FileOpen(f, Files.InputFile, OpenMode.Input)
@@ -784,6 +787,7 @@ Module modGEPlot
             MessageBox.Show("Error reading the GRD ASCII file " + vbCrLf + _
                             Files.InputFile + vbCrLf + _
                             ex.Message, "GEPlot", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            FileClose(f)
             bReadASCIIGRDSurfer = False
         End Try
 

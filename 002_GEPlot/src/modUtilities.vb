@@ -57,6 +57,9 @@ Module modUtilities
                 'non è un carattere numerico, bisogna verificare se c'é il segno "-"
                 If CodiceASCII = 45 Then
                     If (InStr(1, tBox.Text, "-") <> 0) Then CodiceASCII = 0
+                Else
+                    ' Only the minus passes among the codes below "0".
+                    CodiceASCII = 0
                 End If
 
             Else
@@ -305,6 +308,8 @@ Module modUtilities
             ' Any failure, including an HTTP error status, yields False. The request blocks the
             ' calling thread until a response or a timeout.
             wResponse = wRequest.GetResponse()
+            ' Closed at once, so the connection is free for the next request to the same host.
+            wResponse.Close()
             WebSiteIsAvailable = True
         Catch ex As Exception
             WebSiteIsAvailable = False

@@ -28,6 +28,7 @@ Module modWM
         watermark_bm.MakeTransparent(watermark_bm.GetPixel(0, 0))
         Dim g As Graphics = Graphics.FromImage(result_bm)
         g.DrawImage(watermark_bm, x, y)
+        g.Dispose()
     End Sub
 
 End Module

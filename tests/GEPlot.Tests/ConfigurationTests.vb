@@ -21,12 +21,16 @@ Public Class ConfigurationTests
                    Initialise()
                    Dim sAfterRemoveAll() As String = Nothing
                    Dim bAddAtTen As Boolean
+                   Dim oEdit As New LabelEditEventArgs(0, "abc")
                    Ui.Answer = "Yes"
                    DialogTests.Drive(New GEPlot.frmLevels, Sub(f)
                                                                For i As Integer = 1 To 10
                                                                    AddLevel(f, (i * 10).ToString)
                                                                Next
                                                                bAddAtTen = f.btnAdd.Enabled
+                                                               ' A level edited in place to text that is not a number
+                                                               GetType(ListView).GetMethod("OnAfterLabelEdit", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance) _
+                                                                   .Invoke(f.lstViewLevels, {oEdit})
                                                                f.btnRemoveAll.PerformClick()
                                                                sAfterRemoveAll = Rows(f)
                                                                AddLevel(f, "10")
@@ -41,6 +45,7 @@ Public Class ConfigurationTests
                                                            End Sub)
 
                    Assert.False(bAddAtTen)
+                   Assert.True(oEdit.CancelEdit)
                    Assert.Empty(sAfterRemoveAll)
                    Assert.Equal("Modify the selected level ?", Ui.Messages.Single())
                    Assert.Equal(2, iLevels)
@@ -61,6 +66,24 @@ Public Class ConfigurationTests
                    Assert.True(bLeftOpen)
                    Assert.Equal("Levels for contours must be in increasing order.", Ui.Messages.Single())
                    Assert.Equal(0, iLevels)
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub Levels_ForGridsAFallingRowKeepsTheStoredLevels()
+        Ui.Run(Sub()
+                   Initialise()
+                   Options.PlotType = PlotType.Grids.ToString
+                   SetLevels(0, 10, 20)
+                   Dim sFile As String = NewFolder() & "/levels.csv"
+                   File.WriteAllLines(sFile, {"From,To", "1,2,0,0,0,0,0,0,50,2,0,a", "30,20,0,0,0,0,0,0,50,2,0,b"})
+                   DialogTests.Drive(New GEPlot.frmLevels, Sub(f)
+                                                               f.LoadLevels(sFile)
+                                                               f.btnOk.PerformClick()
+                                                           End Sub)
+                   Assert.Equal("Initial level must be smaller than final level.", Ui.Messages.Single())
+                   Assert.Equal(2, iLevels)
+                   Assert.Equal({10.0, 20.0}, Levels.Select(Function(l) l.FinalValue))
                End Sub)
     End Sub
 
@@ -102,15 +125,16 @@ Public Class ConfigurationTests
     <Theory>
     <InlineData(3, "")>
     <InlineData(11, "Too much levels in file.")>
-    <InlineData(-1, "Error reading the level file.")>
-    Public Sub Levels_LoadFromAFile(ByVal iLevelsInFile As Integer, ByVal sMessage As String)
+    <InlineData(-1, "Error reading the level file.", "1,2,3")>
+    <InlineData(-1, "Error reading the level file.", "1,2,300,0,0,0,0,255,50,2,0,bad")>
+    Public Sub Levels_LoadFromAFile(ByVal iLevelsInFile As Integer, ByVal sMessage As String, Optional ByVal sBadRow As String = Nothing)
         Ui.Run(Sub()
                    Initialise()
                    Options.PlotType = PlotType.Grids.ToString
                    Dim sFile As String = NewFolder() & "/levels.csv"
                    Dim oLines As New List(Of String) From {"From,To,FillR,FillG,FillB,LineR,LineG,LineB,Opacity,Width,Height,Caption"}
                    oLines.AddRange(Enumerable.Range(0, Math.Max(iLevelsInFile, 1)).Select(AddressOf LevelLine))
-                   If iLevelsInFile < 0 Then oLines.Add("1,2,3")
+                   If iLevelsInFile < 0 Then oLines.Add(sBadRow)
                    File.WriteAllLines(sFile, oLines)
                    DialogTests.Drive(New GEPlot.frmLevels, Sub(f)
                                                                f.LoadLevels(sFile)
@@ -268,6 +292,37 @@ Public Class ConfigurationTests
             Dim sError As String = oChild.StandardError.ReadToEnd()
             Assert.True(oChild.WaitForExit(120000))
             Assert.True(oChild.ExitCode = 1, sError)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub WebSiteCheck_CanBeRepeated()
+        Dim oProbe As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
+        oProbe.Start()
+        Dim iPort As Integer = CType(oProbe.LocalEndpoint, Net.IPEndPoint).Port
+        oProbe.Stop()
+        Dim sSite As String = "http://127.0.0.1:" & iPort & "/"
+        Using oSite As New Net.HttpListener
+            oSite.Prefixes.Add(sSite)
+            oSite.Start()
+            Dim oServer As New Threading.Thread(Sub()
+                                                    Try
+                                                        Do
+                                                            Dim oContext As Net.HttpListenerContext = oSite.GetContext()
+                                                            oContext.Response.ContentLength64 = 2
+                                                            oContext.Response.OutputStream.Write({79, 75}, 0, 2)
+                                                            oContext.Response.Close()
+                                                        Loop
+                                                    Catch
+                                                        ' Stopped
+                                                    End Try
+                                                End Sub) With {.IsBackground = True}
+            oServer.Start()
+            Net.WebRequest.DefaultWebProxy = Nothing
+            ' More requests than the connections kept open for one host
+            For i As Integer = 1 To 3
+                Assert.True(GEPlot.modUtilities.WebSiteIsAvailable(sSite), "Request " & i)
+            Next
         End Using
     End Sub
 

@@ -50,6 +50,7 @@ Public Class DialogTests
     <InlineData("missing.txt", "out.kml", "0")>
     <InlineData("grid.txt", "", "0")>
     <InlineData("grid.txt", "out.kml", "")>
+    <InlineData("grid.txt", "out.kml", "x")>
     Public Sub InputOutput_RefusesMissingFields(ByVal sInput As String, ByVal sOutput As String, ByVal sHeaders As String)
         Ui.Run(Sub()
                    Dim sDir As String = NewFolder()
@@ -62,6 +63,30 @@ Public Class DialogTests
                                                                               End Sub)
                    Assert.True(bLeftOpen)
                    Assert.False(InputDefined.bInputOutput)
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub InputOutput_GridNeedsNoHeaderCountAndPreLoadRefusesOneThatIsNotANumber()
+        Ui.Run(Sub()
+                   Dim sDir As String = NewFolder()
+                   Configure(WriteGrid(sDir & "/grid.txt", 4, 3), String.Empty, 0, 0)
+                   Drive(New GEPlot.frmInputOutput, Sub(f)
+                                                        f.txtHeaders.Text = "x"
+                                                        f.btnPreload.PerformClick()
+                                                    End Sub)
+                   Assert.Equal("Specify the number of header records to skip.", Ui.Messages.Single())
+
+                   File.WriteAllText(sDir & "/grid.grd", "DSAA")
+                   Files.InputFile = sDir & "/grid.grd"
+                   sExtension = ".grd"
+                   Drive(New GEPlot.frmInputOutput, Sub(f)
+                                                        f.txtOutputFile.Text = sDir & "/grid.kml"
+                                                        f.txtHeaders.Text = ""
+                                                        f.btnOk.PerformClick()
+                                                    End Sub)
+                   Assert.True(InputDefined.bInputOutput)
+                   Assert.Equal(0, Files.Headers)
                End Sub)
     End Sub
 
@@ -151,6 +176,22 @@ Public Class DialogTests
     End Sub
 
     <Fact>
+    Public Sub Coordinates_RefuseAGridSizeThatIsNotANumber()
+        Ui.Run(Sub()
+                   Initialise()
+                   Dim bLeftOpen As Boolean = Drive(New GEPlot.frmCoordinates, Sub(f)
+                                                                                  f.txtGridSizeX.Text = "."
+                                                                                  f.txtGridSizeY.Text = "500"
+                                                                                  f.txtPointsX.Text = "10"
+                                                                                  f.txtPointsY.Text = "10"
+                                                                                  f.btnOk.PerformClick()
+                                                                              End Sub)
+                   Assert.True(bLeftOpen)
+                   Assert.False(InputDefined.bCoordinates)
+               End Sub)
+    End Sub
+
+    <Fact>
     Public Sub PlotTypeDomainAndOptions_OkStoreTheirSettings()
         Ui.Run(Sub()
                    Initialise()
@@ -188,8 +229,27 @@ Public Class DialogTests
                End Sub)
     End Sub
 
+    <Fact>
+    Public Sub Domain_TickingTheBorderEnablesWidthAndColourAndOkKeepsAWidthNotListed()
+        Ui.Run(Sub()
+                   Initialise()
+                   Domain.BorderWidth = 0
+                   Dim bEnabled As Boolean
+                   Drive(New GEPlot.frmDomain, Sub(f)
+                                                   f.chkShowDomainBorder.Checked = True
+                                                   bEnabled = f.cmbBorderWidth.Enabled And f.btnBorderColor.Enabled
+                                                   f.btnOk.PerformClick()
+                                               End Sub)
+                   Assert.True(bEnabled)
+                   Assert.True(Domain.DrawDomain)
+                   Assert.Equal(0S, Domain.BorderWidth)
+                   Assert.True(InputDefined.bDomain)
+               End Sub)
+    End Sub
+
     <Theory>
     <InlineData("0", True)>
+    <InlineData(".", True)>
     <InlineData("1", False)>
     Public Sub Options_RefuseAFactorNotPositiveOrAGridWithoutOutlineAndFill(ByVal sFactor As String, ByVal bOutline As Boolean)
         Ui.Run(Sub()
@@ -282,6 +342,7 @@ Public Class DialogTests
     <InlineData("200", "45", "0")>
     <InlineData("10", "95", "0")>
     <InlineData("10", "45", "91")>
+    <InlineData("-", "45", "0")>
     Public Sub View_RefusesValuesOutOfRange(ByVal sLongitude As String, ByVal sLatitude As String, ByVal sTilt As String)
         Ui.Run(Sub()
                    Initialise()
@@ -296,6 +357,17 @@ Public Class DialogTests
                    Assert.True(bLeftOpen)
                    Assert.False(InputDefined.bView)
                End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub ActionOptions_GridSizeAndBorderWidthConvertFromTheirText()
+        Dim oGridSize As ComponentModel.TypeConverter = ComponentModel.TypeDescriptor.GetConverter(GetType(GEPlot.clsGridSize))
+        Assert.True(oGridSize.CanConvertTo(GetType(String)))
+        Assert.Equal("10,3", oGridSize.ConvertToString(New GEPlot.clsGridSize With {.X = 10, .Y = 3}))
+        Dim oOptions As New GEPlot.clsActionOptions
+        Dim oWidth As ComponentModel.PropertyDescriptor = ComponentModel.TypeDescriptor.GetProperties(oOptions)("BorderWidth")
+        oWidth.SetValue(oOptions, oWidth.Converter.ConvertFromString("3"))
+        Assert.Equal(3S, oOptions.BorderWidth)
     End Sub
 
     <Fact>

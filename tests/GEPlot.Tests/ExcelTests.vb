@@ -58,6 +58,7 @@ Public Class ExcelTests
     <InlineData(0, 2, 3, 1, "At least three columns are needed")>
     <InlineData(2, 2, 3, 1, "Excel sheet does not contain data.")>
     <InlineData(1, 2, 2, 1, "Coordinates and values cannot be in the same fields.")>
+    <InlineData(1, 0, 2, 3, "Coordinates and values cannot be in the same fields.")>
     Public Sub ExcelFields_RefuseAWrongChoice(ByVal iSheet As Integer, ByVal iX As Integer, ByVal iY As Integer, ByVal iValues As Integer, ByVal sMessage As String)
         Ui.Run(Sub()
                    Dim sDir As String = NewFolder()
@@ -75,6 +76,19 @@ Public Class ExcelTests
 
                    Assert.StartsWith(sMessage, Ui.Messages.Single())
                    Assert.Equal(0, Files.Sheet)
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub ExcelFields_SelectOnAMissingFileGivesItsMessage()
+        Ui.Run(Sub()
+                   Dim sDir As String = NewFolder()
+                   Configure(Workbook(sDir), sDir & "/grid.kml", 4, 3)
+                   ShowFields(Sub(f)
+                                  File.Delete(Files.InputFile)
+                                  f.btnSelect.PerformClick()
+                              End Sub)
+                   Assert.StartsWith("Error reading the MS Excel file.", Ui.Messages.Single())
                End Sub)
     End Sub
 

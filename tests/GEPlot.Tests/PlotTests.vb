@@ -174,6 +174,8 @@ Public Class PlotTests
 
                    Dim sKml As String = File.ReadAllText(sDir & "/grid.kml")
                    Assert.True(bCreated)
+                   ' Well-formed, gx prefix declared
+                   Call New Xml.XmlDocument().LoadXml(sKml)
                    ' Levels 5 and 15, and the domain border; no line at 100
                    Assert.Equal(3, Count(sKml, "<Placemark>"))
                    Assert.Contains("<name>5</name>", sKml)
@@ -216,10 +218,13 @@ Public Class PlotTests
                    Options.GreaterEqual = bGreaterEqual
                    SetLevels(0, 10, 20, 30, 40)
                    Levels(3).Height = 100
+                   Levels(1).Caption = Nothing
+                   Domain.DrawDomain = True
 
                    Create()
 
                    Dim sKml As String = File.ReadAllText(sDir & "/grid.kml")
+                   Call New Xml.XmlDocument().LoadXml(sKml)
                    Dim sLevels() As String = sKml.Split({"<!-- Begin Level"}, StringSplitOptions.None).Skip(1).ToArray()
                    Assert.Equal(4, sLevels.Length)
                    Assert.Equal(iFirst, Count(sLevels(0), "<Polygon>"))

@@ -17,18 +17,22 @@ Namespace My
             ' A 14-digit, year-first stamp, so entries sort by time as text.
             Dim dateout As String = Format(myDate, "yyyyMMddHHmmss")
             ' AppendText creates the file if it is missing, so every failure adds to the same log.
-            Dim fs As System.IO.StreamWriter = System.IO.File.AppendText(sFileName)
+            ' A log that cannot be written still leaves the message below to the user.
+            Try
+                Dim fs As System.IO.StreamWriter = System.IO.File.AppendText(sFileName)
 
-            ' Writing vbCrLf through WriteLine leaves blank lines between this entry and the
-            ' previous one.
-            fs.WriteLine(vbCrLf)
-            fs.WriteLine(dateout)
-            fs.WriteLine(e.Exception.Message)
-            fs.WriteLine("********************")
-            fs.WriteLine(e.Exception.StackTrace)
-            fs.WriteLine("********************")
-            fs.WriteLine(e.Exception.ToString())
-            fs.Close()
+                ' Writing vbCrLf through WriteLine leaves blank lines between this entry and the
+                ' previous one.
+                fs.WriteLine(vbCrLf)
+                fs.WriteLine(dateout)
+                fs.WriteLine(e.Exception.Message)
+                fs.WriteLine("********************")
+                fs.WriteLine(e.Exception.StackTrace)
+                fs.WriteLine("********************")
+                fs.WriteLine(e.Exception.ToString())
+                fs.Close()
+            Catch
+            End Try
 
             msg = "Exception caught globally." & vbCrLf & e.Exception.Message
             msg = msg & vbCrLf & vbCrLf & "A log file has been generated in " & vbCrLf
