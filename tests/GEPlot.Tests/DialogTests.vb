@@ -158,7 +158,8 @@ Public Class DialogTests
     <Theory>
     <InlineData("400", "10", "Grid size along X cannot be smaller than 500 m")>
     <InlineData("500", "61", "Number of points along X must be smaller than 60")>
-    Public Sub Coordinates_KeepTheEvaluationLimits(ByVal sSize As String, ByVal sPoints As String, ByVal sMessage As String)
+    <InlineData(".", "10", "")>
+    Public Sub Coordinates_KeepTheEvaluationLimitsAndRefuseWhatIsNotANumber(ByVal sSize As String, ByVal sPoints As String, ByVal sMessage As String)
         Ui.Run(Sub()
                    Initialise()
                    Drive(New GEPlot.frmCoordinates, Sub(f)
@@ -169,25 +170,9 @@ Public Class DialogTests
                                                         f.btnOk.PerformClick()
                                                     End Sub)
 
-                   Assert.StartsWith(sMessage, Ui.Messages.Single())
+                   If sMessage = "" Then Assert.Empty(Ui.Messages) Else Assert.StartsWith(sMessage, Ui.Messages.Single())
                    Assert.False(InputDefined.bCoordinates)
                    Assert.Equal(0, Coordinates.XPoints)
-               End Sub)
-    End Sub
-
-    <Fact>
-    Public Sub Coordinates_RefuseAGridSizeThatIsNotANumber()
-        Ui.Run(Sub()
-                   Initialise()
-                   Dim bLeftOpen As Boolean = Drive(New GEPlot.frmCoordinates, Sub(f)
-                                                                                  f.txtGridSizeX.Text = "."
-                                                                                  f.txtGridSizeY.Text = "500"
-                                                                                  f.txtPointsX.Text = "10"
-                                                                                  f.txtPointsY.Text = "10"
-                                                                                  f.btnOk.PerformClick()
-                                                                              End Sub)
-                   Assert.True(bLeftOpen)
-                   Assert.False(InputDefined.bCoordinates)
                End Sub)
     End Sub
 
