@@ -22,7 +22,6 @@ Inherits ExpandableObjectConverter
                 ' Parse string to extract "X,Y".
                 Dim xyVals As String = CStr(value)
                 Dim V() As String
-                Dim newString As String = ""
                 ' A missing second part, as in "5", leaves V with one element, so V(1) throws and
                 ' the Catch turns it into an ArgumentException. Parts after the second, as in
                 ' "1,2,3", are ignored.

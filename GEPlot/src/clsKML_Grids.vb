@@ -536,7 +536,7 @@ Friend Class clsKML_Grids
 
   Private Sub WriteStyles(ByVal iFn As Integer)
 
-    Dim sWidth As String, sFillColor As String, sLineColor As String
+    Dim sFillColor As String, sLineColor As String
     Dim sHexOpacity As String, sStyleId As String, i As Integer
 
     PrintLine(iFn, "  <!-- Begin Style Definitions -->")

@@ -297,7 +297,6 @@ Public Class frmInputOutput
             Else
                 'file statistics
                 Dim sFileStat As String = System.IO.Path.GetFileNameWithoutExtension(txtInputFile.Text) + "_stat.txt"
-                Dim sStatFolder As String = System.IO.Path.GetDirectoryName(txtInputFile.Text)
                 Dim sFileStatAndPath As String = System.IO.Path.GetDirectoryName(txtInputFile.Text) + "\" + sFileStat
                 If System.IO.File.Exists(sFileStatAndPath) Then
                     System.Diagnostics.Process.Start(sFileStatAndPath)

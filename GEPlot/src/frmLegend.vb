@@ -131,18 +131,11 @@ Public Class frmLegend
             'I have titles.
             'Split the titles  in the textBox every time you find a newline.
             Dim StrSplit() As String = txtLegendTitles.Lines
-            Dim sLine As Integer
-            For sLine = 0 To StrSplit.GetUpperBound(0)
-                'nothing. here for information.
-            Next
-
-            'MAX_LEGEND_TITLE_LINES = 10
             iTitleNum = StrSplit.GetLength(0)
 
-            ' The check uses a literal 10 while the message shows MAX_LEGEND_TITLE_LINES, so keep
-            ' the two equal. Exit Sub runs before any Legend field is written, so a rejected save
-            ' changes nothing and the form stays open.
-            If iTitleNum > 10 Then
+            ' Exit Sub runs before any Legend field is written, so a rejected save changes nothing
+            ' and the form stays open.
+            If iTitleNum > MAX_LEGEND_TITLE_LINES Then
                 'Too much
                 Dim myString As String = "Too much title lines in legend (" & _
                     iTitleNum.ToString & ")." & Environment.NewLine & _

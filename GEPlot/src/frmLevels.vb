@@ -216,16 +216,16 @@ Public Class frmLevels
     End Sub
 
     ''' <summary>
-    ''' Clearing the selection sets iSel to -1 but leaves the editor fields as they were. The colour
-    ''' buttons take the cells' BackColor.
-    ''' </summary>
-    ''' <summary>
     ''' The initial value can be edited in place; text that is not a number is not taken.
     ''' </summary>
     Private Sub lstViewLevels_AfterLabelEdit(ByVal sender As Object, ByVal e As System.Windows.Forms.LabelEditEventArgs) Handles lstViewLevels.AfterLabelEdit
         If e.Label IsNot Nothing AndAlso Not IsNumeric(e.Label) Then e.CancelEdit = True
     End Sub
 
+    ''' <summary>
+    ''' Clearing the selection sets iSel to -1 but leaves the editor fields as they were. The colour
+    ''' buttons take the cells' BackColor.
+    ''' </summary>
     Private Sub lstViewLevels_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles lstViewLevels.SelectedIndexChanged
         iSel = -1
         If lstViewLevels.SelectedIndices.Count > 0 Then
@@ -394,9 +394,6 @@ Public Class frmLevels
     End Sub
     Sub LoadLevels(ByVal sFile As String)
         ' employed too in menu
-        Dim clfill, clLine As Drawing.Color
-        clfill = btnFillColor.BackColor
-        clLine = btnLineColor.BackColor
         Dim FileNum As Integer
         Dim sLine As String
         Dim bNoError As Boolean = True
@@ -404,7 +401,6 @@ Public Class frmLevels
         FileOpen(FileNum, sFile, OpenMode.Input)
         Dim astr() As String
         Dim sFillColor, sLineColor, sErr As String
-        Dim arInt() As Integer
 
 
         ' The first line is the header written by btnSaveLevels and is skipped.
@@ -462,9 +458,7 @@ Public Class frmLevels
                astr(1), sFillColor, sLineColor, _
                astr(8), astr(9), astr(10), astr(11))
         Loop
-        ReDim arInt(0)
-        arInt(0) = FileNum
-        FileClose(arInt)
+        FileClose(FileNum)
 
         ' The remove buttons are enabled even if no row was read.
         btnRemoveAll.Enabled = True
@@ -548,9 +542,7 @@ Public Class frmLevels
                     Levels(ik).LineWidth.ToString & "," & Levels(ik).Height.ToString & "," & Levels(ik).Caption
                 Print(numLevelsFile, sLinea & vbNewLine)
             Next ik
-            Dim arInt(0) As Integer
-            arInt(0) = numLevelsFile
-            FileClose(arInt)
+            FileClose(numLevelsFile)
         Catch ex As Exception
             Dim str As String = "Error saving levels file '" & sFile & "'" & vbNewLine & ex.Message
             IssueErrorMessage(str)

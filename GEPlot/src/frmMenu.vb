@@ -1056,7 +1056,6 @@ Public Class frmMenu
             ' C:\data\run1_stat.txt.
             Dim sStatisticsFile As String = Path.GetFileNameWithoutExtension(Files.InputFile) & "_stat.txt"
 
-            Dim sPath As String = Path.GetDirectoryName(Files.InputFile)
             Dim sFullPath As String = Path.GetDirectoryName(Files.InputFile) & "\" & sStatisticsFile
 
             If File.Exists(sFullPath) Then

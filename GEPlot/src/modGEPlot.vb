@@ -358,7 +358,6 @@ Module modGEPlot
         bReadExcelFile = False
 
         Dim iBuffer As Integer
-        Dim iColumns As Integer
         Dim oExcel As Object = Nothing
         Dim oSheet As Object
         Dim i As Integer
@@ -386,8 +385,6 @@ Module modGEPlot
 
             'To Find the total no of rows used in the worksheet
             iBuffer = oSheet.UsedRange.Rows.count
-            'To Find the total no of columns used in the worksheet
-            iColumns = oSheet.UsedRange.Columns.count
             ' Row 1 is taken as a header, and rows 2 to the last used row are read. bError1 to
             ' bError3 flag X, Y and the value separately, so each bad cell gets its own message.
             Dim bError1, bError2, bError3 As Boolean
@@ -549,7 +546,6 @@ Module modGEPlot
         ' It is used when the level set tool is used.
 
         Dim iBuffer As Integer
-        Dim iColumns As Integer
         Dim oExcel As Object = Nothing
         Dim oSheet As Object
         Dim i As Integer
@@ -575,8 +571,6 @@ Module modGEPlot
 
             'To Find the total no of rows used in the worksheet
             iBuffer = oSheet.UsedRange.Rows.count
-            'To Find the total no of columns used in the worksheet
-            iColumns = oSheet.UsedRange.Columns.count
             Dim bError As Boolean
             bError = False
 

@@ -653,8 +653,6 @@ Module modUtilities
     ''' <returns>The DateTime value of the specified string, parsed with the current culture or, failing that, with the user culture.</returns>
     ''' <remarks></remarks>
     Public Function DateValidated(ByVal sString As String) As DateTime
-        Dim dateSpecial As New DateTime
-
         ' Only a FormatException leads to the second try with UserCultureInfo. If that parse fails
         ' too, its exception reaches the caller.
         Try
