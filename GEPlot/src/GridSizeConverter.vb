@@ -37,7 +37,7 @@ Inherits ExpandableObjectConverter
                 End If
             Catch ex As Exception
                 ' Throw the exception.
-                Throw New ArgumentException(CStr("Cannot convert '" + value + "' to type GridSize"))
+                Throw New ArgumentException("Cannot convert '" + value + "' to type GridSize")
             End Try
         End If
         Return MyBase.ConvertFrom(context, culture, value)

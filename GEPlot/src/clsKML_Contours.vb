@@ -661,7 +661,7 @@ Friend Class clsKML_Contours
         Dim sDescription As String = String.Empty
         Dim sCaption As String
         Dim sStyle As String
-        Dim sSegment As Object
+        Dim sSegment As String
 
         Dim sZone As String
 

@@ -36,10 +36,10 @@ Public Class frmDomain
     Private Sub btnOk_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnOk.Click
         Domain.DrawDomain = chkShowDomainBorder.Checked
         ' With no width selected, as when the stored one is not 1 to 10, the stored width stays.
-        If cmbBorderWidth.Text <> String.Empty Then Domain.BorderWidth = CShort(CInt(cmbBorderWidth.Text))
-        Domain.BorderColor.R = CType(btnBorderColor.BackColor.R, Byte)
-        Domain.BorderColor.G = CType(btnBorderColor.BackColor.G, Byte)
-        Domain.BorderColor.B = CType(btnBorderColor.BackColor.B, Byte)
+        If cmbBorderWidth.Text <> String.Empty Then Domain.BorderWidth = CShort(cmbBorderWidth.Text)
+        Domain.BorderColor.R = btnBorderColor.BackColor.R
+        Domain.BorderColor.G = btnBorderColor.BackColor.G
+        Domain.BorderColor.B = btnBorderColor.BackColor.B
         ' Set before the menu and summary refresh so both see the domain as defined.
         InputDefined.bDomain = True
         EnableDisableMenu()

@@ -77,11 +77,11 @@ Public Class frmLegend
             'we reach the end of that glorious universe far away.
 
             'In order to prevent this infinite loop I will introduce a boolean switch.
-            hscrLegend.Value = (CDbl(picLeg.Left) / CDbl(picDisplay.Width - picLeg.Width)) * 100
+            hscrLegend.Value = picLeg.Left / (picDisplay.Width - picLeg.Width) * 100
             ' Maps the box offset to 0..100 over its free travel. With the design sizes the travel
             ' is 90 - 20 = 70, so Top 35 gives 50. A stored position past the travel gives a Value
             ' over 100, which throws, and the outer Catch then skips filling the titles.
-            vscrLegend.Value = (CDbl(picLeg.Top) / CDbl(picDisplay.Height - picLeg.Height)) * 100
+            vscrLegend.Value = picLeg.Top / (picDisplay.Height - picLeg.Height) * 100
 
             'For completeness I'll fill the coordinate textboxes.
             txtLegendX.Text = hscrLegend.Value.ToString
@@ -239,13 +239,13 @@ Public Class frmLegend
                 picLeg.Top = Math.Min(picDisplay.Height - picLeg.Height, picLeg.Top)
                 ' Setting Value from code does not raise the Scroll event, which only fires on
                 ' user action, so this cannot re-enter the scroll handlers and loop.
-                vscrLegend.Value = (CDbl(picLeg.Top) / CDbl(picDisplay.Height - picLeg.Height)) * 100
+                vscrLegend.Value = picLeg.Top / (picDisplay.Height - picLeg.Height) * 100
                 txtLegendY.Text = vscrLegend.Value.ToString
 
                 picLeg.Left += (e.Location.X - LegStartCoord.X)
                 picLeg.Left = Math.Max(0, picLeg.Left)
                 picLeg.Left = Math.Min(picDisplay.Width - picLeg.Width, picLeg.Left)
-                hscrLegend.Value = (CDbl(picLeg.Left) / CDbl(picDisplay.Width - picLeg.Width)) * 100
+                hscrLegend.Value = picLeg.Left / (picDisplay.Width - picLeg.Width) * 100
                 txtLegendX.Text = hscrLegend.Value.ToString
             End If
         End If

@@ -36,14 +36,14 @@ Public Class frmLevels
             cmbLineWidth.Items.Clear()
             Dim jj As Byte
             For jj = 1 To 10
-                cmbLineWidth.Items.Add(CObj(jj))
+                cmbLineWidth.Items.Add(jj)
             Next jj
             cmbLineWidth.SelectedIndex = 0
 
             cmbOpacity.Items.Clear()
             Dim ii As Byte
             For ii = 1 To 100
-                cmbOpacity.Items.Add(CObj(ii))
+                cmbOpacity.Items.Add(ii)
             Next ii
             cmbOpacity.SelectedIndex = 0
 
@@ -99,8 +99,8 @@ Public Class frmLevels
             Dim sLineColor As String = Levels(i).LineColor.R.ToString & "," & Levels(i).LineColor.G.ToString & "," & Levels(i).LineColor.B.ToString
             ' ListViewMakeRow takes the swatch colours from the two buttons, so they are set per
             ' level before each row is made. After the loop they show the last level's colours.
-            btnFillColor.BackColor = Color.FromArgb(CInt(Levels(i).FillColor.R), CInt(Levels(i).FillColor.G), CInt(Levels(i).FillColor.B))
-            btnLineColor.BackColor = Color.FromArgb(CInt(Levels(i).LineColor.R), CInt(Levels(i).LineColor.G), CInt(Levels(i).LineColor.B))
+            btnFillColor.BackColor = Color.FromArgb(Levels(i).FillColor.R, Levels(i).FillColor.G, Levels(i).FillColor.B)
+            btnLineColor.BackColor = Color.FromArgb(Levels(i).LineColor.R, Levels(i).LineColor.G, Levels(i).LineColor.B)
             ListViewMakeRow(lstViewLevels, Levels(i).InitialValue.ToString, _
                Levels(i).FinalValue.ToString, sFillColor, sLineColor, _
                Levels(i).Opacity.ToString, Levels(i).LineWidth.ToString, Levels(i).Height.ToString, Levels(i).Caption)
@@ -553,7 +553,7 @@ Public Class frmLevels
     Private Sub txtInitialValue_KeyPress(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyPressEventArgs) Handles txtInitialValue.KeyPress
         Dim KeyAscii As Short = CShort(Asc(eventArgs.KeyChar))
         AccettaSoloNumeri(KeyAscii, Me.txtInitialValue, True, True, True)
-        eventArgs.KeyChar = Chr(CInt(KeyAscii))
+        eventArgs.KeyChar = Chr(KeyAscii)
         ' A KeyAscii of 0 after the check means the key is rejected, so it is marked handled and
         ' not typed.
         If KeyAscii = 0 Then
@@ -563,7 +563,7 @@ Public Class frmLevels
     Private Sub txtFinalValue_KeyPress(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyPressEventArgs) Handles txtFinalValue.KeyPress
         Dim KeyAscii As Short = CShort(Asc(eventArgs.KeyChar))
         AccettaSoloNumeri(KeyAscii, Me.txtFinalValue, True, True, True)
-        eventArgs.KeyChar = Chr(CInt(KeyAscii))
+        eventArgs.KeyChar = Chr(KeyAscii)
         If KeyAscii = 0 Then
             eventArgs.Handled = True
         End If
@@ -572,7 +572,7 @@ Public Class frmLevels
     Private Sub txtHeight_KeyPress(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyPressEventArgs) Handles txtHeight.KeyPress
         Dim KeyAscii As Short = CShort(Asc(eventArgs.KeyChar))
         AccettaSoloNumeri(KeyAscii, Me.txtHeight, True, True, True)
-        eventArgs.KeyChar = Chr(CInt(KeyAscii))
+        eventArgs.KeyChar = Chr(KeyAscii)
         If KeyAscii = 0 Then
             eventArgs.Handled = True
         End If

@@ -995,8 +995,8 @@ Module modGEPlot
             Next
             oTitleColor = System.Drawing.Color.FromArgb(Legend.TitleColor.R, Legend.TitleColor.G, Legend.TitleColor.B)
 
-            Dim sBMPLegendFile As Object
-            Dim sBufferBMP As Object
+            Dim sBMPLegendFile As String
+            Dim sBufferBMP As String
             ' The bitmap path is the output folder plus the output name plus ".bmp".
             ' PlotKML_Grids, PlotKML_Contours and KMZ build the same name, so all four must change
             ' together.
@@ -1306,8 +1306,8 @@ Module modGEPlot
 
             ' legend
             If Legend.DrawLegend = True Then
-                Dim sBufferFullPath As Object
-                Dim sBufferBMP As Object
+                Dim sBufferFullPath As String
+                Dim sBufferBMP As String
                 Dim sBufferExtension As String
 
                 ' Name of bmp legend file
