@@ -277,8 +277,8 @@ Friend Class clsCreateLegend
             'to draw the watermark
             Dim i1 As Integer
             Dim j1 As Integer
-            Dim m_lPicWMfreq As Integer
-            Dim m_rWM As Integer
+            Dim iWMColumnStep As Integer
+            Dim iWMRowStep As Integer
             Dim bmpPicWM As Bitmap
             'sets WM
             bmpPicWM = New Bitmap(frmMenu.picWM.Image)
@@ -288,15 +288,15 @@ Friend Class clsCreateLegend
             ' i1 51 and column starts at -109, -29, 51, 131 and 211.
             i1 = (m_BitmapW - frmMenu.picWM.Size.Width) \ 2
             j1 = (m_BitmapH - frmMenu.picWM.Size.Height) \ 2
-            m_lPicWMfreq = 2 * frmMenu.picWM.Size.Width
-            m_rWM = 3 * frmMenu.picWM.Size.Height
+            iWMColumnStep = 2 * frmMenu.picWM.Size.Width
+            iWMRowStep = 3 * frmMenu.picWM.Size.Height
             Dim j2 As Short
             Dim i2 As Short
             ' Offsets span -2 to 2 column steps and -3 to 3 row steps, so tile positions can be
             ' negative.
             For j2 = -2 To 2
                 For i2 = -3 To 3
-                    Call modWM.DrawWatermark(bmpPicWM, bmpLeg, i1 + j2 * m_lPicWMfreq, j1 + i2 * m_rWM)
+                    Call modWM.DrawWatermark(bmpPicWM, bmpLeg, i1 + j2 * iWMColumnStep, j1 + i2 * iWMRowStep)
                 Next
             Next
 
@@ -346,8 +346,8 @@ Friend Class clsCreateLegend
         End If
 
         For j = 0 To m_iLevelsNumber - 1
-            Dim LabelSizeold As SizeF = g.MeasureString(m_sLevelCaptions(j), fntLeg)
-            Dim lWidth As Integer = CInt(LabelSizeold.Width)
+            Dim LabelSize As SizeF = g.MeasureString(m_sLevelCaptions(j), fntLeg)
+            Dim lWidth As Integer = CInt(LabelSize.Width)
             Dim imax As Integer = CInt(50.0F + lWidth)
             ' 20 pixels per level row, or the square size when it is larger, independent of font
             ' height.

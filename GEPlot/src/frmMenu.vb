@@ -33,10 +33,10 @@ Public Class frmMenu
             Call InitialiseVariables()
 
             ' Creates the window caption
-            Dim sVersioneAtt As String = CStr(My.Application.Info.Version.Major & "." & _
+            Dim sVersioneAtt As String = My.Application.Info.Version.Major & "." & _
                                     My.Application.Info.Version.Minor & "." & _
                                     My.Application.Info.Version.Build & "." & _
-                                    My.Application.Info.Version.Revision) & " (" & ProgramInfo.sVersione & ")"
+                                    My.Application.Info.Version.Revision & " (" & ProgramInfo.sVersione & ")"
 
             ' iGetSeconds returns 0 when melnetor.dll is missing, 17 when its checksum test fails and
             ' 37 when it passes. Any value below 30 arms the tm timer the next time a guarded
@@ -437,7 +437,7 @@ Public Class frmMenu
 
     End Sub
 
-    Private Sub frmMain_FormClosing(ByVal sender As System.Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
+    Private Sub frmMenu_FormClosing(ByVal sender As System.Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
 
     End Sub
 
@@ -445,7 +445,7 @@ Public Class frmMenu
     ''' Closing this form ends the whole process through End, so any other open form goes with it,
     ''' including a Me.Close call made from Load.
     ''' </summary>
-    Private Sub frmMain_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
+    Private Sub frmMenu_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
         'Closes everything
         End
     End Sub

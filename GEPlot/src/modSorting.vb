@@ -60,7 +60,7 @@ Module modSorting
     ''' <param name="L">Lower index</param>
     ''' <param name="R">Higher index</param>
     ''' <remarks></remarks>
-    Public Sub QuickSort33(vArray(,) As Object, AccordingTo As Integer, Dimension2Size As Integer, L As Integer, R As Integer)
+    Public Sub QuickSortByColumn(vArray(,) As Object, AccordingTo As Integer, Dimension2Size As Integer, L As Integer, R As Integer)
         ' Same partition as QuickSort, comparing column AccordingTo of each row after CDbl. A cell
         ' that CDbl cannot convert throws InvalidCastException.
         Dim i As Integer = L   'lowest index 
@@ -104,8 +104,8 @@ Module modSorting
         End While
 
         'recunstruction process
-        If (L < j) Then QuickSort33(vArray, AccordingTo, Dimension2Size, L, j)
-        If (i < R) Then QuickSort33(vArray, AccordingTo, Dimension2Size, i, R)
+        If (L < j) Then QuickSortByColumn(vArray, AccordingTo, Dimension2Size, L, j)
+        If (i < R) Then QuickSortByColumn(vArray, AccordingTo, Dimension2Size, i, R)
 
     End Sub
 

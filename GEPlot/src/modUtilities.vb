@@ -160,17 +160,17 @@ Module modUtilities
 
         ElseIf (lColor > (256 * 256 - 1)) Then
             Dim bBlue, bGreen, bRed As Byte
-            Dim dummy As Integer
+            Dim iRedGreen As Integer
 
-            bGreen = Int(lColor / 256 / 256)
-            dummy = lColor Mod (256 * 256)
+            bBlue = Int(lColor / 256 / 256)
+            iRedGreen = lColor Mod (256 * 256)
             ' The middle byte is zero here, so the text gets "000" in the middle.
-            If dummy < 256 Then
-                sColor = Trim(Format(dummy, "0##")) & ",000," & Trim(Format(bGreen, "0##"))
+            If iRedGreen < 256 Then
+                sColor = Trim(Format(iRedGreen, "0##")) & ",000," & Trim(Format(bBlue, "0##"))
             Else
-                bRed = dummy Mod 256
-                bBlue = Int(dummy / 256)
-                sColor = Trim(Format(bRed, "0##")) & "," & Trim(Format(bBlue, "0##")) & "," & Trim(Format(bGreen, "0##"))
+                bRed = iRedGreen Mod 256
+                bGreen = Int(iRedGreen / 256)
+                sColor = Trim(Format(bRed, "0##")) & "," & Trim(Format(bGreen, "0##")) & "," & Trim(Format(bBlue, "0##"))
             End If
         End If
 
@@ -208,9 +208,9 @@ Module modUtilities
 
         Dim dDeg As Double = dDegDec
         Dim dDegInt, dMin, dSec, dFraz As Double
-        Dim iSign As Double
+        Dim dSign As Double
         Dim sConversion As String
-        If dDeg < 0 Then iSign = -1 Else iSign = 1
+        If dDeg < 0 Then dSign = -1 Else dSign = 1
         dDeg = Abs(dDeg)
 
         dDegInt = Int(dDeg)
@@ -218,7 +218,7 @@ Module modUtilities
         dMin = Int(dFraz * 60)
         dFraz = dFraz * 60 - dMin
         dSec = dFraz * 60
-        dDegInt = iSign * dDegInt
+        dDegInt = dSign * dDegInt
         sConversion = Trim(Str(dDegInt)) & "#" & Trim(Str(dMin)) & "#" & Trim(Str(dSec))
         Return sConversion
 
@@ -299,12 +299,12 @@ Module modUtilities
     Friend Function WebSiteIsAvailable(ByVal linkText As String) As Boolean
         ' A malformed address makes the Uri constructor throw here, outside the Try, so the caller
         ' gets the exception.
-        Dim sURL As New Uri(linkText)
+        Dim oURL As New Uri(linkText)
         Dim wRequest As System.Net.WebRequest
         Dim wResponse As System.Net.WebResponse
 
         Try
-            wRequest = System.Net.WebRequest.Create(sURL)
+            wRequest = System.Net.WebRequest.Create(oURL)
             ' Any failure, including an HTTP error status, yields False. The request blocks the
             ' calling thread until a response or a timeout.
             wResponse = wRequest.GetResponse()
@@ -317,7 +317,7 @@ Module modUtilities
 
         wResponse = Nothing
         wRequest = Nothing
-        sURL = Nothing
+        oURL = Nothing
     End Function
 #End Region
 
