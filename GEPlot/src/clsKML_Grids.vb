@@ -288,7 +288,7 @@ Friend Class clsKML_Grids
     End Set
   End Property
 
-  Public WriteOnly Property dHeigths() As Double()
+  Public WriteOnly Property dHeights() As Double()
     Set(ByVal Value() As Double)
       m_dHeight = Value
     End Set

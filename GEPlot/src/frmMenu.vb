@@ -879,18 +879,18 @@ Public Class frmMenu
         End If
 
         ' Separator
-        Dim bfound As Boolean = True
+        Dim bNotFound As Boolean = True
         ' iSep is a Byte, so the loop handles at most 256 separators.
         Dim iSep As Byte
 
         For iSep = 0 To sSeparators.GetUpperBound(0)
             If Files.Separator = sSeparators(iSep) Then
-                bfound = False
+                bNotFound = False
                 Exit For
             End If
         Next
 
-        If bfound Then
+        If bNotFound Then
             sMessage += System.Environment.NewLine & "- Unknown fields separator: " & Files.Separator
         End If
 
@@ -1035,15 +1035,15 @@ Public Class frmMenu
     End Sub
 
     Private Sub tsmiOutput_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tsmiOutput.Click
-        OpenStatisticsMenu()
+        OpenStatisticsFile()
     End Sub
 
     Private Sub tsbOutput_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tsbOutput.Click
-        OpenStatisticsMenu()
+        OpenStatisticsFile()
     End Sub
 
-    Private Sub OpenStatisticsMenu()
-        ' Open the statistics menu
+    Private Sub OpenStatisticsFile()
+        ' Open the statistics file
         Try
 
             If Files.InputFile = String.Empty Then

@@ -1272,7 +1272,7 @@ Module modGEPlot
 
             ' levels
             oKMLGrid.iLevels = iLevels
-            oKMLGrid.dHeigths = lHeightLevels
+            oKMLGrid.dHeights = lHeightLevels
             oKMLGrid.iLineWidths = lLineThicknessLevels
             oKMLGrid.iOpacities = lOpacityLevels
 
