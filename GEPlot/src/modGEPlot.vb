@@ -1422,16 +1422,12 @@ Module modGEPlot
             Dim dSeuilBasse() As Double
             Dim lLineThicknessLevels() As Byte
             Dim lCouleurLineLevels() As System.Drawing.Color
-            Dim lOpacityLevels() As Byte
-            Dim lHeightLevels() As Double
             Dim sCaptionLevels() As String
 
             ReDim dSeuilBasse(0 To iLevels - 1)
 
             ReDim lLineThicknessLevels(0 To iLevels - 1)
             ReDim lCouleurLineLevels(0 To iLevels - 1)
-            ReDim lOpacityLevels(0 To iLevels - 1)
-            ReDim lHeightLevels(0 To iLevels - 1)
             ReDim sCaptionLevels(0 To iLevels - 1)
 
             Dim h As Integer
@@ -1441,8 +1437,6 @@ Module modGEPlot
                 lCouleurLineLevels(h) = System.Drawing.Color.FromArgb(Levels(h).LineColor.R,
                                                                       Levels(h).LineColor.G,
                                                                       Levels(h).LineColor.B)
-                lOpacityLevels(h) = Levels(h).Opacity
-                lHeightLevels(h) = Levels(h).Height
                 sCaptionLevels(h) = Levels(h).Caption
             Next
 
@@ -1867,10 +1861,10 @@ Module modGEPlot
         Dim sKMLFile As String
         Dim sBMPFile As String
 
-        Dim sFile As String
-        sFile = IO.Path.GetExtension(Files.OutputFile)
+        Dim sOutputExtension As String
+        sOutputExtension = IO.Path.GetExtension(Files.OutputFile)
         ' Plain .kml output is already final; only .kmz needs packing.
-        If sFile.ToLower <> ".kmz" Then
+        If sOutputExtension.ToLower <> ".kmz" Then
             Exit Sub
         End If
 
@@ -1887,9 +1881,9 @@ Module modGEPlot
         ' The BMP file name
         sBMPFile = String.Empty
         If Legend.DrawLegend = True Then
-            Dim Buffer2 As String
-            Buffer2 = IO.Path.GetFileNameWithoutExtension(Files.OutputFile) + ".bmp"
-            sBMPFile = IO.Path.GetDirectoryName(Files.OutputFile) + "\" + Buffer2
+            Dim sBMPName As String
+            sBMPName = IO.Path.GetFileNameWithoutExtension(Files.OutputFile) + ".bmp"
+            sBMPFile = IO.Path.GetDirectoryName(Files.OutputFile) + "\" + sBMPName
         End If
 
         Try
