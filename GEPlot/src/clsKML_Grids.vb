@@ -826,10 +826,10 @@ Friend Class clsKML_Grids
     Dim i As Integer, sCoordinates As String
     Dim sName As String = String.Empty, sDescription As String = String.Empty
     Dim sStyleId As String, bVal As Boolean
-    Dim m_UTMZone As String
+    Dim sZone As String
 
     ' The zone is passed as the number, a space, then the letter, for example "33 T".
-    m_UTMZone = m_iUTMZone.ToString + " " + m_sUTMZoneLetter
+    sZone = m_iUTMZone.ToString + " " + m_sUTMZoneLetter
 
 
     ' ---------------------------------------------------------------------
@@ -897,10 +897,10 @@ Friend Class clsKML_Grids
           dYR = dY + m_dGridSizeY
 
           If m_bLonLat = False Then
-            Call UTMtoLL(22, dY, dX, m_UTMZone, dSWLat, dSWLon)
-            Call UTMtoLL(22, dY, dXR, m_UTMZone, dSELat, dSELon)
-            Call UTMtoLL(22, dYR, dXR, m_UTMZone, dNELat, dNELon)
-            Call UTMtoLL(22, dYR, dX, m_UTMZone, dNWLat, dNWLon)
+            Call UTMtoLL(22, dY, dX, sZone, dSWLat, dSWLon)
+            Call UTMtoLL(22, dY, dXR, sZone, dSELat, dSELon)
+            Call UTMtoLL(22, dYR, dXR, sZone, dNELat, dNELon)
+            Call UTMtoLL(22, dYR, dX, sZone, dNWLat, dNWLon)
           Else
             dSWLon = dX
             dSWLat = dY
@@ -978,9 +978,9 @@ Friend Class clsKML_Grids
 
     Dim dLon1 As Double, dLat1 As Double, dLon2 As Double, dLat2 As Double
     Dim dLon3 As Double, dLat3 As Double, dLon4 As Double, dLat4 As Double
-    Dim sQuad As String, sQ As String, m_UTMZone As String
+    Dim sQuad As String, sQ As String, sZone As String
 
-    m_UTMZone = m_iUTMZone.ToString + " " + m_sUTMZoneLetter
+    sZone = m_iUTMZone.ToString + " " + m_sUTMZoneLetter
 
     PrintLine(iFn, "  <!-- Begin Domain -->")
     PrintLine(iFn, "  <Placemark>")
@@ -1003,10 +1003,10 @@ Friend Class clsKML_Grids
 
       ' Corners go round counter-clockwise from south-west: SW, SE, NE, NW. Northing is passed
       ' before easting, and the outputs come back as latitude then longitude.
-      Call UTMtoLL(22, m_dY_Min, m_dX_Min, m_UTMZone, dLat1, dLon1)
-      Call UTMtoLL(22, m_dY_Min, m_dX_Max, m_UTMZone, dLat2, dLon2)
-      Call UTMtoLL(22, m_dY_Max, m_dX_Max, m_UTMZone, dLat3, dLon3)
-      Call UTMtoLL(22, m_dY_Max, m_dX_Min, m_UTMZone, dLat4, dLon4)
+      Call UTMtoLL(22, m_dY_Min, m_dX_Min, sZone, dLat1, dLon1)
+      Call UTMtoLL(22, m_dY_Min, m_dX_Max, sZone, dLat2, dLon2)
+      Call UTMtoLL(22, m_dY_Max, m_dX_Max, sZone, dLat3, dLon3)
+      Call UTMtoLL(22, m_dY_Max, m_dX_Min, sZone, dLat4, dLon4)
 
     Else
 
